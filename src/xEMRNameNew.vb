@@ -1,0 +1,255 @@
+Imports System.Xml
+
+''' <summary>
+''' Wraps one NameNew element held as the root of a private XmlDocument. All properties act on that
+''' one element.
+''' </summary>
+Public Class xEMRNameNew
+
+	Private mvarNamespacePrefix As String
+	Private mvarNamespace As String
+	
+	Private mvarClsNamespace As String
+	Private mvarClsSchemaName As String
+	
+	Private mvarXMLElement As System.Xml.XmlElement
+	Private mvarXMLDOM As XmlDocument
+	
+	'NameNew Document Element value
+	Private mvarIsEmpty As Boolean
+	
+	
+  Dim iStatus As Integer
+
+	Public ReadOnly Property ClsNamespace() As String
+		Get
+			Return mvarClsNamespace
+		End Get
+	End Property
+	
+	Public ReadOnly Property NamespacePrefix() As String
+		Get
+			Return mvarNamespacePrefix
+		End Get
+	End Property
+	
+  ''' <summary>
+  ''' Creates the root element once. An empty prefix yields an unqualified name, otherwise
+  ''' EMR:NameNew, both in the class namespace. Being the document element, it leaves no room for a
+  ''' second root.
+  ''' </summary>
+  Private Sub InitElement()
+		If mvarXMLElement Is Nothing Then
+			If mvarNamespacePrefix = "" Then
+				mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarClsSchemaName, mvarClsNamespace)
+      Else
+        mvarXMLElement = mvarXMLDOM.CreateNode(XmlNodeType.Element, mvarNamespacePrefix & ":" & mvarClsSchemaName, mvarClsNamespace)
+			End If
+			mvarXMLDOM.AppendChild(mvarXMLElement)
+		End If
+	End Sub
+	
+	''' <summary>
+	''' Side effect: child elements are removed before the element is returned, while text and
+	''' attributes remain. The returned element is the live one.
+	''' </summary>
+	Public ReadOnly Property xmlNode() As System.Xml.XmlElement
+		Get
+			GenerateXML()
+			Return mvarXMLElement
+		End Get
+	End Property
+	
+	''' <summary>
+	''' Swaps the root for a deep copy of the argument, so this object never edits the caller's
+	''' node. Nothing removes the root, and the next access rebuilds an empty element. Failures come
+	''' back as False, not as exceptions.
+	''' </summary>
+	Public Function LoadXMLNode(ByRef objXMLNode As System.Xml.XmlNode) As Boolean
+		Try
+      With mvarXMLDOM
+        If Not .DocumentElement Is Nothing Then
+          .RemoveChild(.DocumentElement)
+        End If
+        If Not objXMLNode Is Nothing Then
+          .AppendChild(.ImportNode(objXMLNode, True))
+        End If
+        LoadNodes()
+
+      End With
+			LoadXMLNode = True
+		Catch e As Exception
+			LoadXMLNode = False
+		End Try
+	End Function
+	
+	Public Sub New()
+		InitDOM()
+		
+		mvarNamespacePrefix = "EMR"
+		mvarNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
+		mvarClsNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
+		mvarClsSchemaName = "NameNew"
+	End Sub
+	
+  Private Sub InitDOM()
+    mvarXMLDOM = New XmlDocument
+  End Sub
+
+Private Sub GenerateXML()
+		InitElement()
+
+    'Remove all existing child nodes of NameNew
+    Dim nlChildNodes As XmlNodeList
+    nlChildNodes = mvarXMLElement.SelectNodes("./*")
+    Dim itmCNode As XmlNode
+    Dim objCNode As XmlNode
+    Dim objAttr As XmlAttribute
+    For Each itmCNode In nlChildNodes
+        mvarXMLElement.RemoveChild(itmCNode)
+    Next
+
+    nlChildNodes = Nothing
+    objCNode = Nothing
+    objAttr = Nothing
+  End Sub
+	
+  Private Sub LoadNodes()
+    mvarXMLElement = mvarXMLDOM.DocumentElement
+
+  End Sub
+	
+  ''' <summary>
+  ''' Reads also call InitElement, so a getter on a new instance creates the element. A missing
+  ''' attribute returns an empty string.
+  ''' </summary>
+  Public Property aID() As Object
+    Get
+      InitElement()
+      Return mvarXMLElement.GetAttribute("ID")
+    End Get
+    Set(ByVal Value As Object)
+      InitElement()
+      mvarXMLElement.SetAttribute("ID", Value)
+    End Set
+  End Property
+	
+	Public Property aClass() As Object
+		Get
+			InitElement()
+			Return mvarXMLElement.GetAttribute("Class")
+		End Get
+		Set(ByVal Value As Object)
+			InitElement()
+			mvarXMLElement.SetAttribute("Class", Value)
+		End Set
+	End Property
+	
+	Public Property aAlias() As Object
+		Get
+			InitElement()
+			Return mvarXMLElement.GetAttribute("Alias")
+		End Get
+		Set(ByVal Value As Object)
+			InitElement()
+			mvarXMLElement.SetAttribute("Alias", Value)
+		End Set
+	End Property
+	
+	Public Property aKey() As Object
+		Get
+			InitElement()
+			Return mvarXMLElement.GetAttribute("Key")
+		End Get
+		Set(ByVal Value As Object)
+			InitElement()
+			mvarXMLElement.SetAttribute("Key", Value)
+		End Set
+	End Property
+	
+	Public Property aKeyCase() As Object
+		Get
+			InitElement()
+			Return mvarXMLElement.GetAttribute("KeyCase")
+		End Get
+		Set(ByVal Value As Object)
+			InitElement()
+      ' The four listed values pass. Others raise only when validations are enabled and are stored
+      ' as given otherwise.
+      Select Case Value
+        Case "Title"
+        Case "Lower"
+        Case "Upper"
+        Case "Mixed"
+        Case Else
+          If mvarSTValidations Then
+            'Invalid xEMRNameNew aKeyCase enumeration value '  Value  ' for element  mvarXMLElement.LocalName
+            Err.Raise(-2147221500, ".xEMRNameNew.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+          End If
+      End Select
+      mvarXMLElement.SetAttribute("KeyCase", Value)
+		End Set
+	End Property
+	
+	Public Property aType() As Object
+		Get
+			InitElement()
+			Return mvarXMLElement.GetAttribute("Type")
+		End Get
+		Set(ByVal Value As Object)
+			InitElement()
+			mvarXMLElement.SetAttribute("Type", Value)
+		End Set
+	End Property 
+	
+	Public Property aSubtype() As Object
+		Get
+			InitElement()
+			Return mvarXMLElement.GetAttribute("Subtype")
+		End Get
+		Set(ByVal Value As Object)
+			InitElement()
+			mvarXMLElement.SetAttribute("Subtype", Value)
+		End Set
+	End Property
+	
+	' Name New Attribute href Read Write Property
+	Public Property ahref() As Object
+		Get
+			InitElement()
+			Return mvarXMLElement.GetAttribute("href")
+		End Get
+		Set(ByVal Value As Object)
+			InitElement()
+			mvarXMLElement.SetAttribute("href", Value)
+		End Set
+	End Property
+	
+	' Name New Vstring
+	Public Property vString() As String
+		Get
+			InitElement()
+			Return mvarXMLElement.InnerText
+		End Get
+		Set(ByVal Value As String)
+			InitElement()
+			If Not Value Is Nothing Then
+				' Empty input is written via InnerXml to clear all children. Non-empty input goes
+				' via InnerText, so angle brackets are kept as text, not parsed.
+				If Value.Length = 0 Or Value = vbNullString Then
+					mvarIsEmpty = True
+				Else
+					mvarIsEmpty = False
+				End If
+			Else
+				mvarIsEmpty = False
+			End If
+			If mvarIsEmpty Then
+				mvarXMLElement.InnerXml = Value
+			Else
+				mvarXMLElement.InnerText = Value
+			End If
+		End Set
+	End Property
+
+End Class
