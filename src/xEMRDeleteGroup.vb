@@ -69,7 +69,7 @@ Public Class xEMRDeleteGroup
                 mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(Value.CloneNode(True), True))
                 LoadNodes()
             Else
-                RaiseError(-2147221500, mvarXMLElement.LocalName & ".LoadNode: invalid schema cast - cannot cast node " & Value.LocalName & " to " & mvarXMLElement.LocalName)
+                Err.Raise(-2147221500, ".xEMRDeleteGroup.xmlNode", mvarXMLElement.LocalName & ".LoadNode: invalid schema cast - cannot cast node " & Value.LocalName & " to " & mvarXMLElement.LocalName)
             End If
         End Set
     End Property

@@ -464,7 +464,7 @@ Public Class xQueryResponse
 				Case "Upper"
 				Case "Mixed"
 				Case Else
-					If solraTra.modxResponseEMR0011VBn40.mvarSTValidations Then
+					If modxResponseEMR0011VBn40.mvarSTValidations Then
 						' The error text concatenates value, so value has to be convertible to
 						' a string.
 						Err.Raise(-2147221500, ".xQueryResponse.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
