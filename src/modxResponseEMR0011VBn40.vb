@@ -65,7 +65,7 @@ Module modxResponseEMR0011VBn40
     Private mvarValidateException As System.Xml.Schema.XmlSchemaException
     Public strReturnRootSchema As String
     Public mvarMinimalXML As Boolean
-    Public NSManager As System.Xml.XmlNamespaceManager
+    Public NSManager As System.Xml.XmlNamespaceManager = GetNSM()
 
     'Modular Constants
     Public Const LOADERROR As Short = 1

@@ -18,4 +18,58 @@ Public Class ResponseTests
         Assert.Equal("abc", objRoot.SelectSingleNode("EMR:DeleteGroup/EMR:Instance", nsm).InnerText)
     End Sub
 
+    Friend Shared Function FilledResponse() As xResponseEMR
+        Dim objResponse As New xResponseEMR
+        objResponse.aKeyCase = "Upper"
+        With objResponse.eGetGroup
+            .aID = "G1"
+            .eInstance.vString = "inst"
+            .eErrorStatus.vString = "0"
+            Dim objUser As New xEMRUser
+            objUser.vString = "first"
+            .eGroupUsers.eUserCol.AddObject(objUser, "u1")
+            objUser = New xEMRUser
+            objUser.vString = "second"
+            .eGroupUsers.eUserCol.AddObject(objUser, "u2")
+        End With
+        With objResponse.eGetPatient.eQuery.eRequest
+            .eGetRecords.vPositiveInteger = 10
+            Dim objSeed As New xQuerySeed
+            objSeed.eExact.eName.vString = "LastName"
+            objSeed.eExact.eValue.vString = "Smith"
+            .eSeeds.eSeedCol.AddObject(objSeed)
+            objSeed = New xQuerySeed
+            objSeed.eBeginsWith.eName.vString = "FirstName"
+            .eSeeds.eSeedCol.AddObject(objSeed)
+        End With
+        Return objResponse
+    End Function
+
+    <Fact>
+    Public Sub LoadXMLNodeReadsBackValuesAttributesQueryAndCollections()
+        Dim objResponse As xResponseEMR = FilledResponse()
+        Dim strWritten As String = objResponse.xmlNode.OuterXml
+
+        Dim objLoaded As New xResponseEMR
+        Assert.True(objLoaded.LoadXMLNode(objResponse.xmlNode))
+
+        Assert.Equal("Upper", objLoaded.aKeyCase)
+        Assert.Equal("G1", objLoaded.eGetGroup.aID)
+        Assert.Equal("inst", objLoaded.eGetGroup.eInstance.vString)
+        Assert.Equal(2L, objLoaded.eGetGroup.eGroupUsers.eUserCol.Count)
+        Assert.Equal("second", objLoaded.eGetGroup.eGroupUsers.eUserCol(2).vString)
+        With objLoaded.eGetPatient.eQuery.eRequest
+            Assert.Equal(10L, .eGetRecords.vPositiveInteger)
+            Assert.Equal(2L, .eSeeds.eSeedCol.Count)
+            Assert.Equal("Smith", .eSeeds.eSeedCol(1).eExact.eValue.vString)
+            Assert.Equal("FirstName", .eSeeds.eSeedCol(2).eBeginsWith.eName.vString)
+        End With
+        Assert.Equal(strWritten, objLoaded.xmlNode.OuterXml)
+
+        ' A section's class loads its own element as well.
+        Dim objSection As New xEMRGetPatient
+        Assert.True(objSection.LoadXMLNode(objResponse.eGetPatient.xmlNode))
+        Assert.Equal(objResponse.eGetPatient.xmlNode.OuterXml, objSection.xmlNode.OuterXml)
+    End Sub
+
 End Class
