@@ -179,7 +179,8 @@ Module modxResponseEMR0011VBn40
             xmlDOM = New System.Xml.XmlDocument
 
             xsdDom.Load(strSchemaLocation)
-            NamespaceURI = xsdDom.DocumentElement.NamespaceURI
+            ' The schema's namespace is its targetNamespace, not the namespace of xs:schema itself.
+            NamespaceURI = xsdDom.DocumentElement.GetAttribute("targetNamespace")
 
             xmlDOM.Load(strXmlPath)
 
@@ -903,9 +904,8 @@ Module modxResponseEMR0011VBn40
                     ' The namespace is then checked against the NS attribute.
                     xmlNodeListEncryptNodes = xmlDOM.SelectNodes("//*[local-name()='" + Mid(xmlNodeEncryptNode.InnerText, InStr(1, xmlNodeEncryptNode.InnerText, ":", vbBinaryCompare) + 1, Len(xmlNodeEncryptNode.InnerText) - InStr(1, xmlNodeEncryptNode.InnerText, ":", vbBinaryCompare)) + "']")
                     For Each xmlNodeEncrypeNodeNew In xmlNodeListEncryptNodes
-                        If xmlNodeEncrypeNodeNew.NamespaceURI = xmlNodeEncryptNode.Attributes.GetNamedItem("NS").InnerText Then
-                            ' Each matched element needs at least one child node; an empty element
-                            ' has no FirstChild and this line throws.
+                        ' An empty element has no FirstChild and is left as it is.
+                        If xmlNodeEncrypeNodeNew.NamespaceURI = xmlNodeEncryptNode.Attributes.GetNamedItem("NS").InnerText And xmlNodeEncrypeNodeNew.HasChildNodes Then
                             If xmlNodeEncrypeNodeNew.FirstChild.NodeType <> Xml.XmlNodeType.Text Then
                                 ' Element content is encoded as the whole inner markup, converted
                                 ' with the machine's ANSI code page (Encoding.Default) and then
@@ -927,7 +927,7 @@ Module modxResponseEMR0011VBn40
                     For Each xmlNodeEncrypeNodeNew In xmlNodeListEncryptNodes
                         ' A prefixed document must use the exact prefixes of the list, because the
                         ' qualified name is compared here, not the namespace URI.
-                        If xmlNodeEncrypeNodeNew.Name = xmlNodeEncryptNode.InnerText Then
+                        If xmlNodeEncrypeNodeNew.Name = xmlNodeEncryptNode.InnerText And xmlNodeEncrypeNodeNew.HasChildNodes Then
                             If xmlNodeEncrypeNodeNew.FirstChild.NodeType <> Xml.XmlNodeType.Text Then
                                 bytString = System.Convert.ToBase64String(Encoding.Default.GetBytes(xmlNodeEncrypeNodeNew.InnerXml))
                             Else

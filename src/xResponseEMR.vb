@@ -7,7 +7,7 @@ Option Explicit On
 ''' object; the element's children are rebuilt from those objects on every read of xmlNode. The
 ''' element's attributes are stored on the element itself, so they persist across rebuilds.
 ''' </summary>
-Public Class xResponseEMR
+Partial Public Class xResponseEMR
 
     ''' <summary>
     ''' These naming values are fixed by New. InitElement reads the prefix, the class namespace and
