@@ -51,8 +51,12 @@ Module modLM_SendXML
                 ' The body must be fully written and the stream closed before GetResponse sends
                 ' the request.
                 newStream.Close()
-                ' Get the response:
-                theResponse = theRequest.GetResponse()
+                ' Get the response; an error status comes as a WebException that carries it.
+                Try
+                    theResponse = theRequest.GetResponse()
+                Catch webEx As WebException When webEx.Response IsNot Nothing
+                    theResponse = webEx.Response
+                End Try
                 Select Case theResponse.StatusCode
                     Case System.Net.HttpStatusCode.OK
                         ' The status is returned through the String result as "200".
@@ -74,6 +78,9 @@ Module modLM_SendXML
                 End Select
             Catch ex As Exception
                 Throw (ex)
+            Finally
+                ' An open response holds its connection, and the host's connections run out.
+                If theResponse IsNot Nothing Then theResponse.Close()
             End Try
         End If
     End Function

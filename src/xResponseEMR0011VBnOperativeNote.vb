@@ -43,7 +43,7 @@ End Enum
 #End Region
 
 ''' <summary>
-''' The public entry to the module's read, write, validate, save and debug functions.
+''' The public entry to the module's read, write, validate, save, send and debug functions.
 ''' </summary>
 Partial Public Class xResponseEMR
 
@@ -91,6 +91,13 @@ Partial Public Class xResponseEMR
         strFilePath = CreateRepositoryFilePath(RepositoryPath, FileName, FileSuffix, ".xml")
         Save2Repository(strFilePath, GetXML(), "xResponseEMR.SaveToRepository")
         Return strFilePath
+    End Function
+
+    ''' <summary>
+    ''' Posts the response to Url as text/xml and returns "200".
+    ''' </summary>
+    Public Function SendXML(ByVal Url As String, Optional ByVal LoginName As String = "", Optional ByVal Password As String = "") As String
+        Return SendXMLToURL("xResponseEMR.SendXML", GetXML(), Url, LoginName, Password)
     End Function
 
     Public Sub DebugXML(Optional ByVal DebugApp As xmlDebugApp = xmlDebugApp.Notepad, Optional ByVal CustomDebugAppPath As String = "")
