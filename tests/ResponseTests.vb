@@ -18,7 +18,8 @@ Public Class ResponseTests
         Assert.Equal("abc", objRoot.SelectSingleNode("EMR:DeleteGroup/EMR:Instance", nsm).InnerText)
     End Sub
 
-    Friend Shared Function FilledResponse() As xResponseEMR
+    <Fact>
+    Public Sub LoadXMLNodeReadsBackValuesAttributesQueryAndCollections()
         Dim objResponse As New xResponseEMR
         objResponse.aKeyCase = "Upper"
         With objResponse.eGetGroup
@@ -42,12 +43,6 @@ Public Class ResponseTests
             objSeed.eBeginsWith.eName.vString = "FirstName"
             .eSeeds.eSeedCol.AddObject(objSeed)
         End With
-        Return objResponse
-    End Function
-
-    <Fact>
-    Public Sub LoadXMLNodeReadsBackValuesAttributesQueryAndCollections()
-        Dim objResponse As xResponseEMR = FilledResponse()
         Dim strWritten As String = objResponse.xmlNode.OuterXml
 
         Dim objLoaded As New xResponseEMR
