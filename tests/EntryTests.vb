@@ -8,7 +8,7 @@ Imports Xunit
 
 Public Class EntryTests
 
-    Private Const EMRNamespace As String = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
+    Friend Const EMRNamespace As String = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
     Private Const ResponseNamespace As String = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/"
     Private Const Embedded As String = "<EMR:Record xmlns:EMR=""" & EMRNamespace & """><EMR:LastName>Smith</EMR:LastName></EMR:Record>"
 
@@ -24,7 +24,7 @@ Public Class EntryTests
         Return objResponse
     End Function
 
-    Private Shared Function Nsm() As XmlNamespaceManager
+    Friend Shared Function Nsm() As XmlNamespaceManager
         Dim objNsm As New XmlNamespaceManager(New NameTable)
         objNsm.AddNamespace("EMR", EMRNamespace)
         objNsm.AddNamespace("Response", ResponseNamespace)

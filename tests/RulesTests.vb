@@ -60,9 +60,7 @@ Public Class RulesTests
         Assert.Equal(2L, colUsers.Count)
         Assert.Equal("b", colUsers(1).vString)
 
-        Dim objNsm As New XmlNamespaceManager(New NameTable)
-        objNsm.AddNamespace("EMR", "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/")
-        Dim lstUsers As XmlNodeList = objResponse.xmlNode.SelectNodes("EMR:GetGroup/EMR:GroupUsers/EMR:User", objNsm)
+        Dim lstUsers As XmlNodeList = objResponse.xmlNode.SelectNodes("EMR:GetGroup/EMR:GroupUsers/EMR:User", EntryTests.Nsm())
         Assert.Equal(2, lstUsers.Count)
         Assert.Equal("b", lstUsers(0).InnerText)
         Assert.Equal("c", lstUsers(1).InnerText)
