@@ -858,10 +858,12 @@ Public Class xEMRGlobal
 			InitElement()
 			' mvarIsEmpty is never assigned in this class, so it stays False and the InnerText
 			' branch runs.
-			If mvarIsEmpty Then
+			If Not Value.HasValue Then
+				mvarXMLElement.InnerXml = ""
+			ElseIf mvarIsEmpty Then
 				' CStr gives "True" or "False", and LCase turns that into "true" or "false", which
-				' the getter reads back. Value.Value throws InvalidOperationException when Value
-				' is Nothing, so this setter cannot clear the value.
+				' the getter reads back. Value.Value is read only when Value has a value, and
+				' Nothing clears the element above.
 				mvarXMLElement.InnerXml = LCase(CStr(Value.Value))
 
 			Else
