@@ -103,7 +103,7 @@ Friend Class Schema
                     blnReturnCode = SchemaLoad("", sngErrorStatus, strErrorMessage)
 
                 ' The "//" search finds the element anywhere in the document.
-                If xmlDoc.DocumentElement.SelectSingleNode("//lml:Updates") IsNot Nothing Then _
+                If SelectInSchema("//lml:Updates") IsNot Nothing Then _
                     mvarHasUpdates = True Else _
                     mvarHasUpdates = False
             End If
@@ -125,7 +125,7 @@ Friend Class Schema
                 If xmlDoc Is Nothing Then _
                     blnReturnCode = SchemaLoad("", sngErrorStatus, strErrorMessage)
 
-                If xmlDoc.DocumentElement.SelectSingleNode("//lml:SchemaDescription") IsNot Nothing Then _
+                If SelectInSchema("//lml:SchemaDescription") IsNot Nothing Then _
                     mvarSchemaDescription = True Else _
                     mvarSchemaDescription = False
             End If
@@ -147,7 +147,7 @@ Friend Class Schema
                 If xmlDoc Is Nothing Then _
                     blnReturnCode = SchemaLoad("", sngErrorStatus, strErrorMessage)
 
-                If xmlDoc.DocumentElement.SelectSingleNode("//lml:Copyright") IsNot Nothing Then
+                If SelectInSchema("//lml:Copyright") IsNot Nothing Then
                     mvarHasCopyright = True
                 Else
                     mvarHasCopyright = False
@@ -439,7 +439,7 @@ Friend Class Schema
                 If xmlDoc Is Nothing Then _
                     blnReturnCode = SchemaLoad("", sngErrorStatus, strErrorMessage)
 
-                If xmlDoc.DocumentElement.SelectSingleNode("//xsd:group[@name = 'Vocabulary']") IsNot Nothing Then
+                If SelectInSchema("//xsd:group[@name = 'Vocabulary']") IsNot Nothing Then
                     mvarHasVocabulary = True
                 Else
                     mvarHasVocabulary = False
@@ -802,6 +802,18 @@ ErrorHandler:
 
     '****************************************************************************************************
 
+    Private Function SelectInSchema(ByVal strXPath As String) As XmlNode
+        ' Returns Nothing when no document is loaded. The "xsd" prefix maps to the namespace of
+        ' the root element and "lml" to the namespace the document declares for that prefix.
+        If xmlDoc Is Nothing OrElse xmlDoc.DocumentElement Is Nothing Then Return Nothing
+        Dim nsm As New XmlNamespaceManager(xmlDoc.NameTable)
+        nsm.AddNamespace("xsd", xmlDoc.DocumentElement.NamespaceURI)
+        nsm.AddNamespace("lml", xmlDoc.DocumentElement.GetNamespaceOfPrefix("lml"))
+        Return xmlDoc.DocumentElement.SelectSingleNode(strXPath, nsm)
+    End Function
+
+    '****************************************************************************************************
+
     Private Function IsInteger(ByRef strCharacter As String) As Boolean
         '-------------------------------------------------------------------------------------------------
         'Created: Monday, 15 July 2013
@@ -1038,6 +1050,8 @@ ErrorHandler:
                 If File.Exists(strPathXML) Then
                     ' The path is loaded only when the file exists.
                     xmlDoc.Load(strPathXML)
+                Else
+                    GoTo ErrorHandler
                 End If
             Else
                 'pass back the error code and message to the consuming application
