@@ -940,16 +940,18 @@ Public Class xEMRHasAudio
 			' Empty text maps to Nothing, so an element with no value reads as unset rather
 			' than False.
 			If mvarXMLElement.InnerText <> "" Then
-				' Convert.ToBoolean accepts "true" or "false" in any letter case and throws
-				' FormatException on anything else, such as "1" or "yes".
-				vBoolean = System.Convert.ToBoolean(mvarXMLElement.InnerText)
+				' XmlConvert.ToBoolean accepts "true", "false", "1" or "0" (lowercased first, so
+				' any letter case reads) and throws FormatException on anything else, such as "yes".
+				vBoolean = System.Xml.XmlConvert.ToBoolean(LCase(mvarXMLElement.InnerText))
 			Else
 				vBoolean = Nothing
 			End If
 		End Get
 		Set(value As Boolean?)
 			InitElement()
-			If mvarIsEmpty Then
+			If Not value.HasValue Then
+				mvarXMLElement.InnerXml = ""
+			ElseIf mvarIsEmpty Then
 				' CStr of a Boolean gives "True" or "False"; LCase turns them into "true" and
 				' "false", the lowercase form XML Schema booleans use and the getter reads
 				' back.
