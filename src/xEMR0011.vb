@@ -262,7 +262,9 @@ Public Class xEMRActive
 
         Set(ByVal sNewValue As Boolean?)
             InitElement()
-            If mvarIsEmpty Then
+            If Not sNewValue.HasValue Then
+                mvarXMLElement.InnerXml = ""
+            ElseIf mvarIsEmpty Then
                 ' LCase turns True into "true", the lowercase form used by XML Schema
                 ' booleans. Setting InnerText replaces every child node of the element.
                 mvarXMLElement.InnerXml = LCase(sNewValue)
