@@ -252,7 +252,7 @@ Public Class xEMRClauses
             Dim objXML As New XmlDocument
             Try
                 ' Blank or whitespace-only input is ignored and keeps the previous content.
-                If value.Trim.Length > 0 Then
+                If value IsNot Nothing AndAlso value.Trim.Length > 0 Then
                     ' Loading only validates the markup. The unchanged input string is what gets
                     ' encoded and stored.
                     objXML.LoadXml(value)
