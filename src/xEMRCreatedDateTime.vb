@@ -208,7 +208,7 @@ Public Class xEMRCreatedDateTime
         End Get
         Set(ByVal Value As Xml.XmlElement)
             Call InitElement()
-            Call LoadNodes()
+            Call LoadXMLNode(Value)
         End Set
     End Property
 
