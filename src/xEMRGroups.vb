@@ -228,6 +228,9 @@ Public Class xEMRGroups
         End Get
         Set(ByVal Value As Xml.XmlElement)
             Call InitElement()
+            If Not Value Is Nothing Then
+                mvarXMLDOM.ReplaceChild(mvarXMLDOM.ImportNode(Value, True), mvarXMLDOM.DocumentElement)
+            End If
             Call LoadNodes()
         End Set
     End Property
