@@ -207,7 +207,7 @@ Public Class xEMRGroupsNamespace
             xmlNode = mvarXMLElement
         End Get
         Set(ByVal Value As Xml.XmlElement)
-            Call InitElement()
+            Call LoadXMLNode(Value)
             Call LoadNodes()
         End Set
     End Property
