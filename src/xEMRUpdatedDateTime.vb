@@ -207,8 +207,8 @@ Public Class xEMRUpdatedDateTime
             xmlNode = mvarXMLElement
         End Get
         Set(ByVal Value As Xml.XmlElement)
+            Call LoadXMLNode(CType(Value, Xml.XmlNode))
             Call InitElement()
-            Call LoadNodes()
         End Set
     End Property
 
