@@ -382,7 +382,9 @@ Public Property vPositiveInteger() As Nullable(Of Long)
 
     Call InitElement()
 
-    If mvarIsEmpty Then
+    If Not Value.HasValue Then
+        mvarXMLElement.InnerText = ""
+    ElseIf mvarIsEmpty Then
         mvarXMLElement.InnerXml = Value.Value
     Else
         ' The Long is stored as its decimal text, so 25 becomes "25".
