@@ -221,9 +221,9 @@ Public Class xQueryResultRecords
 		End Get
 		Set(Value As Long?)
 			InitElement()
-			If mvarIsEmpty Then
-				' Value.Value needs a value, so assigning Nothing throws InvalidOperationException
-				' before anything is written.
+			If Not Value.HasValue Then
+				mvarXMLElement.InnerXml = ""
+			ElseIf mvarIsEmpty Then
 				mvarXMLElement.InnerXml = CStr(Value.Value)
 			Else 
 				mvarXMLElement.InnerText = CStr(Value.Value)
@@ -437,8 +437,9 @@ Public Class xQueryStart
 		End Get
 		Set(Value As Long?)
 			InitElement()
-			If mvarIsEmpty Then
-				' Assigning Nothing throws InvalidOperationException from Value.Value.
+			If Not Value.HasValue Then
+				mvarXMLElement.InnerXml = ""
+			ElseIf mvarIsEmpty Then
 				mvarXMLElement.InnerXml = CStr(Value.Value)
 			Else 
 				mvarXMLElement.InnerText = CStr(Value.Value)

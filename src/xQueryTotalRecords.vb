@@ -361,7 +361,9 @@ Public Property vInteger() As Nullable(Of Long)
 
     Call InitElement()
 
-    If mvarIsEmpty Then
+    If Not Value.HasValue Then
+        mvarXMLElement.InnerText = ""
+    ElseIf mvarIsEmpty Then
         mvarXMLElement.InnerXml = Value.Value
     Else
         ' The Long is written as decimal text, so 7 becomes "7".

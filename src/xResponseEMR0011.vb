@@ -234,9 +234,11 @@ Public Class xEMRTranscription
 		End Get
 		Set(ByVal Value As Nullable(Of Boolean))
 			' CStr(True) gives "True", which is lowercased to "true" so the text matches the XML
-			' boolean form. A Nothing value throws InvalidOperationException at Value.Value.
+			' boolean form. Nothing clears the text.
 			InitElement()
-			If mvarIsEmpty Then
+			If Not Value.HasValue Then
+				mvarXMLElement.InnerXml = ""
+			ElseIf mvarIsEmpty Then
 				mvarXMLElement.InnerXml = LCase(CStr(Value.Value))
 			Else
 				mvarXMLElement.InnerText = LCase(CStr(Value.Value))
@@ -442,7 +444,9 @@ Public Class xEMRSignature
 		End Get
 		Set(ByVal Value As Nullable(Of Boolean))
 			InitElement()
-			If mvarIsEmpty Then
+			If Not Value.HasValue Then
+				mvarXMLElement.InnerXml = ""
+			ElseIf mvarIsEmpty Then
 				mvarXMLElement.InnerXml = LCase(CStr(Value.Value))
 			Else
 				mvarXMLElement.InnerText = LCase(CStr(Value.Value))
