@@ -845,9 +845,10 @@ Public Class xEMRGlobal
 		Get
 			InitElement()
 			If mvarXMLElement.InnerText <> "" Then
-				' Convert.ToBoolean accepts "true" or "false" in any letter case, with surrounding
-				' whitespace. Other text, such as "1", throws a FormatException.
-				vBoolean = Convert.ToBoolean(mvarXMLElement.InnerText)
+				' XmlConvert.ToBoolean accepts "true", "false", "1" or "0" (lowercased first, so any
+				' letter case reads), with surrounding whitespace. Other text, such as "yes", throws a
+				' FormatException.
+				vBoolean = System.Xml.XmlConvert.ToBoolean(LCase(mvarXMLElement.InnerText))
 
 			Else
 				' An element with no text reads as Nothing, not False.

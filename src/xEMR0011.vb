@@ -253,10 +253,10 @@ Public Class xEMRActive
     Public Property vBoolean() As Boolean?
         Get
             InitElement()
-            ' Empty text leaves the result as Nothing rather than False. Convert.ToBoolean
-            ' accepts "true" or "false" in any letter case and throws FormatException on forms
-            ' such as "1" or "yes".
-            If mvarXMLElement.InnerText <> "" Then vBoolean = Convert.ToBoolean(mvarXMLElement.InnerText)
+            ' Empty text leaves the result as Nothing rather than False. XmlConvert.ToBoolean
+            ' accepts "true", "false", "1" or "0" (lowercased first, so any letter case reads) and
+            ' throws FormatException on forms such as "yes".
+            If mvarXMLElement.InnerText <> "" Then vBoolean = System.Xml.XmlConvert.ToBoolean(LCase(mvarXMLElement.InnerText))
 
         End Get
 

@@ -223,13 +223,13 @@ Public Class xEMRTranscription
 	End Property
 	
 	''' <summary>
-	''' Returns Nothing when the element has no text. Convert.ToBoolean accepts "true" or "false" in
-	''' any case and throws FormatException for other text such as "1".
+	''' Returns Nothing when the element has no text. XmlConvert.ToBoolean accepts "true", "false",
+	''' "1" or "0" (lowercased first, so in any case) and throws FormatException for other text such as "yes".
 	''' </summary>
 	Public Property vBoolean() As Nullable(Of Boolean)
 		Get
 			InitElement()
-			If mvarXMLElement.InnerText <> "" Then vBoolean = Convert.ToBoolean(mvarXMLElement.InnerText)
+			If mvarXMLElement.InnerText <> "" Then vBoolean = System.Xml.XmlConvert.ToBoolean(LCase(mvarXMLElement.InnerText))
 			
 		End Get
 		Set(ByVal Value As Nullable(Of Boolean))
@@ -439,7 +439,7 @@ Public Class xEMRSignature
 	Public Property vBoolean() As Nullable(Of Boolean)
 		Get
 			InitElement()
-			If mvarXMLElement.InnerText <> "" Then vBoolean = Convert.ToBoolean(mvarXMLElement.InnerText)
+			If mvarXMLElement.InnerText <> "" Then vBoolean = System.Xml.XmlConvert.ToBoolean(LCase(mvarXMLElement.InnerText))
 			
 		End Get
 		Set(ByVal Value As Nullable(Of Boolean))
