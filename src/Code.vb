@@ -299,9 +299,8 @@ Public Class xEMRDocuments
 			InitElement()
 			Dim xmlTempDOM As New System.Xml.XmlDocument
 			Try
-				' An empty or whitespace-only string leaves the element unchanged. A Nothing value
-				' fails at Trim with a NullReferenceException, which this Try does not catch.
-				If Value.Trim().Length > 0 Then
+				' Nothing, or an empty or whitespace-only string, leaves the element unchanged.
+				If Value IsNot Nothing AndAlso Value.Trim().Length > 0 Then
 					' LoadXml only proves the string is well-formed. The original string is
 					' encoded, not the parsed DOM, so its formatting is kept exactly.
 					xmlTempDOM.LoadXml(Value)

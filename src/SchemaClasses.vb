@@ -931,10 +931,8 @@ Public Class xEMRDocumentTypes
             Dim objDOM As XmlDocument
             objDOM = New XmlDocument
             Try
-                ' An empty or whitespace-only string leaves the stored content unchanged.
-                ' Nothing makes Trim throw NullReferenceException, and the XmlException
-                ' handler below does not catch it.
-                If value.Trim().Length > 0 Then
+                ' Nothing, or an empty or whitespace-only string, leaves the stored content unchanged.
+                If value IsNot Nothing AndAlso value.Trim().Length > 0 Then
                     ' The parse only checks that the text is well-formed. The caller's string
                     ' is encoded as given, not the parsed form.
                     objDOM.LoadXml(value)

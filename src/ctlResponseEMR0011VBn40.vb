@@ -855,9 +855,8 @@ Public Class xEMRAddressDetails
             objXMLDOM = New Xml.XmlDocument
             Try
 
-                ' Empty or whitespace-only input leaves the stored content unchanged. Nothing
-                ' raises NullReferenceException here, and the Catch below does not handle that.
-                If value.Trim.Length > 0 Then
+                ' Nothing, empty or whitespace-only input leaves the stored content unchanged.
+                If value IsNot Nothing AndAlso value.Trim.Length > 0 Then
                     ' This parse only checks that the text is well-formed. The stored bytes come
                     ' from the original string, so its declaration, whitespace and formatting are
                     ' kept exactly as given.

@@ -401,10 +401,8 @@ Public Class xEMRUsersRoles
             Dim xmlDoc As New XmlDocument
 
             Try
-                ' A Nothing value throws NullReferenceException from Trim, which the XmlException
-                ' handler does not catch. A blank or whitespace-only value leaves the stored text
-                ' unchanged.
-                If (Value.Trim.Length > 0) Then
+                ' Nothing, or a blank or whitespace-only value, leaves the stored text unchanged.
+                If (Value IsNot Nothing AndAlso Value.Trim.Length > 0) Then
                     ' Parsing only checks that the string is well-formed; the original string, not
                     ' the parsed form, is what gets encoded, so its whitespace and any declaration
                     ' are kept.

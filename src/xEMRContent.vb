@@ -254,7 +254,7 @@ Public Class xEMRContent
             Dim objXML As New XmlDocument
             Try
                 ' Empty or whitespace-only input leaves the current content untouched.
-                If value.Trim.Length > 0 Then
+                If value IsNot Nothing AndAlso value.Trim.Length > 0 Then
                     ' The parse only checks that the string is well formed. The original string is
                     ' stored, not a reformatted copy.
                     objXML.LoadXml(value)

@@ -237,7 +237,7 @@ Public Class xEMRDiagnoses
 			lXMLDOM = New XmlDocument
 			Try
 				' Empty or blank text leaves the stored content untouched.
-				If Value.Trim.Length > 0 Then
+				If Value IsNot Nothing AndAlso Value.Trim.Length > 0 Then
 					' Parsing only checks that the string is well formed. The original string, not
 					' a reformatted copy, is what gets encoded.
 					lXMLDOM.LoadXml(Value)

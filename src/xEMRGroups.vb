@@ -278,9 +278,8 @@ Public Class xEMRGroups
             Dim AnyXmlNodeDoc As Xml.XmlDocument = New Xml.XmlDocument
 
             Try
-                ' A Nothing value raises NullReferenceException, which the XmlException handler
-                ' does not catch. Empty or whitespace-only input leaves the element unchanged.
-                If Value.Trim.Length > 0 Then
+                ' Nothing, empty or whitespace-only input leaves the element unchanged.
+                If Value IsNot Nothing AndAlso Value.Trim.Length > 0 Then
                     ' The string is parsed only to check that it is well formed. The original
                     ' string, not the reparsed one, is encoded, so its formatting is kept.
                     AnyXmlNodeDoc.LoadXml(Value)

@@ -239,7 +239,7 @@ Public Class xEMRProceduresToDiagnoses
 			lXMLDOM = New XmlDocument
 			Try
 				' Blank or empty input changes nothing.
-				If Value.Trim.Length > 0 Then
+				If Value IsNot Nothing AndAlso Value.Trim.Length > 0 Then
 					' The parse only validates. The caller's exact string is what gets encoded.
 					lXMLDOM.LoadXml(Value)
 					If lXMLDOM.InnerXml <> "" Then

@@ -382,9 +382,8 @@ Public Class xEMRReport
             Dim xmlDoc As New XmlDocument
 
             Try
-                ' Nothing throws NullReferenceException, which is not caught below. A blank value
-                ' keeps the previous content.
-                If (Value.Trim.Length > 0) Then
+                ' Nothing or a blank value keeps the previous content.
+                If (Value IsNot Nothing AndAlso Value.Trim.Length > 0) Then
                     ' Only well-formedness is checked; the original string is what gets encoded.
                     xmlDoc.LoadXml(Value)
                     If (xmlDoc.InnerXml <> "") Then

@@ -269,10 +269,8 @@ Private Sub GenerateXML()
 			
 			sTmp = New XmlDocument	
 			Try
-				' A blank or whitespace-only value leaves the stored payload unchanged. A Nothing
-				' value fails at Trim with a NullReferenceException, which the handler below does
-				' not catch.
-				If Value.Trim.Length > 0 Then
+				' Nothing, or a blank or whitespace-only value, leaves the stored payload unchanged.
+				If Value IsNot Nothing AndAlso Value.Trim.Length > 0 Then
 					' Parsed only to check well-formedness. The original string, not the parsed
 					' form, is what gets stored.
 					sTmp.LoadXml(Value)

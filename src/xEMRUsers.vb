@@ -244,9 +244,8 @@ Public Class xEMRUsers
 			Call InitElement()
 			Dim oAnyXMLDOM As New XmlDocument
 			Try
-				' Nothing throws here, because Trim is called on it. An empty or whitespace-only
-				' string leaves the stored content unchanged.
-				If value.Trim.Length > 0 Then
+				' Nothing, or an empty or whitespace-only string, leaves the stored content unchanged.
+				If value IsNot Nothing AndAlso value.Trim.Length > 0 Then
 					oAnyXMLDOM.LoadXml(value)
 					If oAnyXMLDOM.InnerXml<> "" Then
 						' The original string is stored, not the reparsed DOM, so its formatting

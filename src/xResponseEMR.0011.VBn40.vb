@@ -273,7 +273,7 @@ Public Class xEMRTemplates
             Dim xDoc As New XmlDocument()
             Try
                 ' A string that is empty or only whitespace leaves the current text unchanged.
-                If value.Trim().Length > 0 Then
+                If value IsNot Nothing AndAlso value.Trim().Length > 0 Then
                     ' Parsing is done only to check well-formedness. The original string is stored
                     ' as given, not the reparsed form.
                     xDoc.LoadXml(value)

@@ -302,10 +302,8 @@ End Sub
 				Dim xmlDoc As System.Xml.XmlDocument
 				xmlDoc = New System.Xml.XmlDocument()
 				Try
-					' An empty or whitespace-only string leaves the stored content unchanged.
-					' Nothing raises NullReferenceException at Trim, which the XmlException
-					' handler below does not catch.
-					If Value.Trim().Length > 0 Then
+					' Nothing, or an empty or whitespace-only string, leaves the stored content unchanged.
+					If Value IsNot Nothing AndAlso Value.Trim().Length > 0 Then
 						' Parsing only checks that the string is well formed. The caller's
 						' original string, not the parsed form, is what gets encoded.
 						xmlDoc.LoadXml(Value)

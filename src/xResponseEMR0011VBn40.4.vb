@@ -882,7 +882,7 @@ Public Class xEMRProcedures
             Dim objTestDOM1 As New System.Xml.XmlDocument
             Try
                 ' An empty or whitespace-only string leaves the current content unchanged.
-                If value.Trim.Length > 0 Then
+                If value IsNot Nothing AndAlso value.Trim.Length > 0 Then
                     ' Parsing here only checks that the string is well-formed. The original
                     ' string, not a reformatted one, is what gets stored.
                     objTestDOM1.LoadXml(value)

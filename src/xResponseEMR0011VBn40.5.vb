@@ -611,9 +611,8 @@ Set(ByVal Value As String)
 Call InitElement()
 Dim oXmlDoc as New System.Xml.XmlDocument
 Try
-' Empty or whitespace-only input leaves the stored content as it was. A Nothing value fails at
-' Trim, and that exception is not caught here.
-If Value.Trim.Length > 0 Then
+' Nothing, empty or whitespace-only input leaves the stored content as it was.
+If Value IsNot Nothing AndAlso Value.Trim.Length > 0 Then
 ' Parsing only checks that the text is well formed; the original string, not the parsed form, is
 ' what gets encoded.
 oXmlDoc.LoadXml(Value)
