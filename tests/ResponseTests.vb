@@ -61,6 +61,13 @@ Public Class ResponseTests
         Dim objSection As New xEMRGetPatient
         Assert.True(objSection.LoadXMLNode(objResponse.eGetPatient.xmlNode))
         Assert.Equal(objResponse.eGetPatient.xmlNode.OuterXml, objSection.xmlNode.OuterXml)
+
+        ' Assigning a class's xmlNode loads that element too.
+        Dim objSource As New xEMRCreatedDateTime
+        objSource.vString = "2026-12-01T08:00:00"
+        Dim objCreated As New xEMRCreatedDateTime
+        objCreated.xmlNode = objSource.xmlNode
+        Assert.Equal("2026-12-01T08:00:00", objCreated.vString)
     End Sub
 
 End Class

@@ -40,6 +40,16 @@ Public Class RulesTests
         ' An element with no text reads as no value.
         Assert.Null(New xEMRActive().vBoolean)
         Assert.Null(New xQueryGetRecords().vPositiveInteger)
+
+        ' The XML boolean form 1 reads as True, and Nothing clears a value.
+        With objLoaded.eGetUser.eActive
+            .xmlNode.InnerText = "1"
+            Assert.Equal(True, .vBoolean)
+            .vBoolean = Nothing
+            Assert.Null(.vBoolean)
+        End With
+        objLoaded.eGetUsers.eQuery.eResponse.eGetRecords.vPositiveInteger = Nothing
+        Assert.Equal("", objLoaded.eGetUsers.eQuery.eResponse.eGetRecords.xmlNode.InnerText)
     End Sub
 
     <Fact>
