@@ -208,7 +208,6 @@ Public Class xEMRGroupsNamespace
         End Get
         Set(ByVal Value As Xml.XmlElement)
             Call LoadXMLNode(Value)
-            Call LoadNodes()
         End Set
     End Property
 
