@@ -207,7 +207,6 @@ Public Class xEMRCreatedDateTime
             xmlNode = mvarXMLElement
         End Get
         Set(ByVal Value As Xml.XmlElement)
-            Call InitElement()
             Call LoadXMLNode(Value)
         End Set
     End Property

@@ -207,8 +207,7 @@ Public Class xEMRUpdatedDateTime
             xmlNode = mvarXMLElement
         End Get
         Set(ByVal Value As Xml.XmlElement)
-            Call LoadXMLNode(CType(Value, Xml.XmlNode))
-            Call InitElement()
+            Call LoadXMLNode(Value)
         End Set
     End Property
 
