@@ -208,7 +208,7 @@ Public Class xEMRActive
                 Case "Upper"
                 Case "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRActive.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRActive.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", sNewValue)
         End Set
@@ -471,7 +471,7 @@ Public Class xEMRFirstNameNew
                 Case Else
                     ' Values outside the four KeyCase names raise only when mvarSTValidations
                     ' is set; otherwise they are stored unchanged.
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRFirstNameNew.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRFirstNameNew.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", sNewValue)
         End Set
@@ -738,7 +738,7 @@ Public Class xEMRLastNameNew
                 Case Else
                     ' Unlisted KeyCase values raise only when mvarSTValidations is set;
                     ' otherwise they are still written.
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRLastNameNew.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRLastNameNew.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", sNewValue)
         End Set
@@ -1002,7 +1002,7 @@ Public Class xEMRSalutation
                 Case Else
                     ' Unlisted KeyCase values raise only when mvarSTValidations is set;
                     ' otherwise they are still written.
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRSalutation.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRSalutation.aKeyCase", "Invalid enumeration value '" + sNewValue + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", sNewValue)
         End Set

@@ -331,7 +331,7 @@ mvarClsSchemaName = "AddClause"
 			Case "Title", "Lower", "Upper", "Mixed"
 			Case Else
 				If mvarSTValidations Then
-				    Err.Raise(-2147221500, ".xEMRAddClause.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+				    Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddClause.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 				End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(value))

@@ -310,7 +310,7 @@ Public Class xEMRAddDiagnosis
 				Case "Mixed"
 				Case Else
 					' An unlisted value raises only when mvarSTValidations is True.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRAddDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			' With validation off, every value reaches this line, so an unlisted value is stored
 			' as given.
@@ -709,7 +709,7 @@ Public Class xEMRUpdateDiagnosis
 				Case "Upper"
 				Case "Mixed"
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRUpdateDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdateDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 		End Set

@@ -287,7 +287,7 @@ Public Class xEMRAddDocument
                     ' A value outside Title, Lower, Upper and Mixed raises only when
                     ' mvarSTValidations is true. Otherwise it is stored as given. A raised
                     ' error happens before SetAttribute, so the previous KeyCase stays.
-                    If mvarSTValidations Then Call Err.Raise(-2147221500, ".xEMRAddDocument.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddDocument.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
         End Set
@@ -639,7 +639,7 @@ Public Class xEMRUpdateDocument
                 Case Else
                     ' Out-of-list KeyCase values raise only when mvarSTValidations is true.
                     ' Otherwise they are stored unchanged.
-                    If mvarSTValidations Then Call Err.Raise(-2147221500, ".xEMRUpdateDocument.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdateDocument.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
         End Set

@@ -282,7 +282,7 @@ Public Class xEMRAddDocumentType
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRAddDocumentType.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddDocumentType.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             Call mvarXMLElement.SetAttribute("KeyCase", value)

@@ -385,7 +385,7 @@ Public Class xEMRAddGroup
                     ' When mvarSTValidations is off, an invalid value raises no error and is still
                     ' written below.
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, _
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, _
                         ".xEMRAddGroup.aKeyCase", _
                         "Invalid enumeration value '" + _
                         Value + "'" + " for element " + mvarXMLElement.LocalName)

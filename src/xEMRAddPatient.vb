@@ -339,7 +339,7 @@ Public Class xEMRAddPatient
 				Case "Mixed" 
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(-2147221500, ".xEMRAddPatient.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.localName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddPatient.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.localName)
 					End If
 			End Select
 			mvarXMLElement.setAttribute("KeyCase", value)

@@ -306,7 +306,7 @@ Public Class xEMRAddProcedure
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     If (mvarSTValidations) Then
-                        Err.Raise(-2147221500, ".xEMRAddProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -371,7 +371,7 @@ Public Class xEMRAddTemplate
 					'check that validations are active and need to be thrown
                     If mvarSTValidations Then
                         ' LocalName is "AddTemplate" here, so the message names that element.
-                        Err.Raise(-2147221500, ".xEMRAddTemplate.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddTemplate.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             ' Runs only when the value is valid or when no error was raised above.

@@ -360,7 +360,7 @@ Public Class xEMRAddUser
 					'no-op
 				Case Else
 					If modxResponseEMR0011VBn40.mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRAddUser.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + Me.mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddUser.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + Me.mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -170,7 +170,7 @@ Public Class xEMRClauses
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations = True Then
-                        Call Err.Raise(-2147221500, ".xEMRClauses.aKeyCase", "Invalid enumeration value '" + Value + "' for element " + mvarXMLElement.LocalName)
+                        Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRClauses.aKeyCase", "Invalid enumeration value '" + Value + "' for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             Call mvarXMLElement.SetAttribute("KeyCase", Value)

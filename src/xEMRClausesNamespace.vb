@@ -166,7 +166,7 @@ Public Class xEMRClausesNamespace
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations = True Then
-                        Call Err.Raise(-2147221500, ".xEMRClausesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "' for element " + mvarXMLElement.LocalName)
+                        Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRClausesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "' for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             Call mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -160,7 +160,7 @@ Public Class xEMRCreatedBy
                 Case Else
                     ' The check applies only while mvarSTValidations is True. When it is False,
                     ' any value is stored unchanged.
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRCreatedBy.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRCreatedBy.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", CType(value, String))
         End Set
@@ -374,7 +374,7 @@ Public Class xEMRUpdatedDate
                 Case "Upper"
                 Case "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRUpdatedDate.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdatedDate.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", CType(value, String))
         End Set
@@ -582,7 +582,7 @@ Public Class xEMRUpdatedBy
                 Case "Upper"
                 Case "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRUpdatedBy.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdatedBy.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", CType(value, String))
         End Set
@@ -790,7 +790,7 @@ Public Class xEMRProcedures
                 Case "Upper"
                 Case "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRProcedures.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRProcedures.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", CType(value, String))
         End Set

@@ -157,7 +157,7 @@ Public Class xEMRCreatedDateTime
             Call InitElement()
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
-                Case Else : If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRCreatedDateTime.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                Case Else : If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRCreatedDateTime.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

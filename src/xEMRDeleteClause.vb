@@ -309,7 +309,7 @@ Public Class xEMRDeleteClause
                     ' When mvarSTValidations is not True, an invalid value raises nothing and is
                     ' still stored below.
                     If (mvarSTValidations = True) Then
-                        Err.Raise(vbObjectError + 4, ".xEMRDeleteClause.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteClause.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
                     '
             End Select

@@ -293,7 +293,7 @@ Public Class xEMRDeleteDiagnosis
 				Case "Title", "Lower", "Upper", "Mixed"
 				Case Else
 					If mvarSTValidations Then _
-							Err.Raise(vbObjectError + 4, ".xEMRDeleteDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+							Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))

@@ -399,7 +399,7 @@ Public Class xEMRDeleteDocument
                     ' An unlisted value raises only when mvarSTValidations is true. Otherwise it
                     ' is stored unchecked.
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRDeleteDocument.aKeyCase", "Invalid enumeration value " + "'" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteDocument.aKeyCase", "Invalid enumeration value " + "'" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -280,7 +280,7 @@ Public Class xEMRDeleteDocumentType
 				Case Else
 					' Validation is skipped when mvarSTValidations is False, and the value is then
 					' stored anyway.
-					If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRDeleteDocumentType.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteDocumentType.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 		End Set

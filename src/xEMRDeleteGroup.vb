@@ -69,7 +69,7 @@ Public Class xEMRDeleteGroup
                 mvarXMLDOM.AppendChild(mvarXMLDOM.ImportNode(Value.CloneNode(True), True))
                 LoadNodes()
             Else
-                Err.Raise(-2147221500, ".xEMRDeleteGroup.xmlNode", mvarXMLElement.LocalName & ".LoadNode: invalid schema cast - cannot cast node " & Value.LocalName & " to " & mvarXMLElement.LocalName)
+                Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteGroup.xmlNode", mvarXMLElement.LocalName & ".LoadNode: invalid schema cast - cannot cast node " & Value.LocalName & " to " & mvarXMLElement.LocalName)
             End If
         End Set
     End Property
@@ -284,7 +284,7 @@ Public Class xEMRDeleteGroup
             Case "Title", "Lower", "Upper", "Mixed"
             Case Else
                 If modxResponseEMR0011VBn40.mvarSTValidations Then
-                    Err.Raise(-2147221500, ".xEMRDeleteGroup.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteGroup.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                 End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

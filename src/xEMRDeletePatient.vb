@@ -265,7 +265,7 @@ Public Class xEMRDeletePatient
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRDeletePatient.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeletePatient.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

@@ -271,7 +271,7 @@ Public Class xEMRDeleteProcedure
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     'invalid value specified
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, _
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, _
                         ".xEMRDeleteProcedure.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             ' When no error is raised, the value is written even if it is not in the list

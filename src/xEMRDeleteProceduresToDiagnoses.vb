@@ -330,7 +330,7 @@ Public Class xEMRDeleteProceduresToDiagnoses
                     ' Other values raise an error only when validations are switched on in the
                     ' shared module. Otherwise they are stored as given.
                     If modxResponseEMR0011VBn40.mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRDeleteProceduresToDiagnoses.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + Me.mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteProceduresToDiagnoses.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + Me.mvarXMLElement.LocalName)
                     End If
             End Select
 

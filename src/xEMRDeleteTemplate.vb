@@ -314,7 +314,7 @@ Private mvarClsNamespace As String
                     ' Other values raise an error only when mvarSTValidations is set. Otherwise
                     ' they are written unchanged.
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRDeleteTemplate.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteTemplate.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)

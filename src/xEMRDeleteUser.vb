@@ -275,7 +275,7 @@ Public Class xEMRDeleteUser
                 Case Else
                     ' The raise happens only when mvarSTValidations is set. Otherwise an invalid
                     ' value is still stored by the next line.
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRDeleteUser" & ".aKeyCase", "Invalid enumeration value '" + objNewValue + "'" + " for element " + Me.mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDeleteUser" & ".aKeyCase", "Invalid enumeration value '" + objNewValue + "'" + " for element " + Me.mvarXMLElement.LocalName)
             End Select
             Me.mvarXMLElement.SetAttribute("KeyCase", objNewValue)
         End Set

@@ -155,7 +155,7 @@ Public Class xEMRDiagnoses
 				Case "Title", "Lower", "Upper", "Mixed"
 					'ok
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRDiagnoses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDiagnoses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 		End Set

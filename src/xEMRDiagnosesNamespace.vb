@@ -156,7 +156,7 @@ Public Class xEMRDiagnosesNamespace
 				Case "Title", "Lower", "Upper", "Mixed"
 					'ok
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRDiagnosesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDiagnosesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 		End Set

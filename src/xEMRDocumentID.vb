@@ -189,7 +189,7 @@ Public Class xEMRDocumentID
 
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRDocumentID.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentID.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", value)
@@ -435,7 +435,7 @@ Public Class xEMRDocumentTitle
 
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRDocumentTitle.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentTitle.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", value)
@@ -678,7 +678,7 @@ Public Class xEMRDocumentCategory
 
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRDocumentCategory.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentCategory.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", value)
@@ -920,7 +920,7 @@ Public Class xEMRMedicalRecordNumber
 
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRMedicalRecordNumber.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRMedicalRecordNumber.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", value)

@@ -191,7 +191,7 @@ Public Class xEMRDocumentProcedures
 				Case "Mixed" 'Do nothing
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRDocumentProcedures.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentProcedures.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			' Runs after the check, so a value that raises leaves the previous attribute in
@@ -432,7 +432,7 @@ Public Class xEMRDocument
 					If mvarSTValidations Then
 						' Raised only for values outside Title, Lower, Upper and Mixed while
 						' mvarSTValidations is on; the attribute is then left as it was.
-						Err.Raise(vbObjectError + 4, ".xEMRDocument.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocument.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute(CStr("KeyCase"), CStr(Value))
@@ -662,7 +662,7 @@ Public Class xEMRExtension
 				Case "Mixed" 'Do nothing
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRExtension.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRExtension.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute(CStr("KeyCase"), CStr(Value))
@@ -893,7 +893,7 @@ Public Class xEMRHasAudio
 				Case "Mixed" 'Do nothing
 				Case Else
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRHasAudio.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRHasAudio.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute(CStr("KeyCase"), CStr(Value))

@@ -184,7 +184,7 @@ Private Sub GenerateXML()
         Case Else
           If mvarSTValidations Then
             'Invalid xEMRDocumentTypesNamespace aKeyCase enumeration value '  Value  ' for element  mvarXMLElement.LocalName
-            Err.Raise(-2147221500, ".xEMRDocumentTypesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+            Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentTypesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
           End If
       End Select
       mvarXMLElement.SetAttribute("KeyCase", Value)

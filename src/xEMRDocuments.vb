@@ -202,7 +202,7 @@ Public Class xEMRDocuments
 				Case Else
 					' Values other than these four raise only when mvarSTValidations is True.
 					' Otherwise the value is written below unchanged.
-					If (mvarSTValidations) Then Call Err.Raise(-2147221500, ".xEMRDocuments.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If (mvarSTValidations) Then Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocuments.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 
 			mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -513,7 +513,7 @@ Public Class xEMRDocumentsNamespace
 				Case Else
 					' As in xEMRDocuments.aKeyCase, other values raise only when mvarSTValidations
 					' is True and are otherwise written unchanged.
-					If (mvarSTValidations) Then Call Err.Raise(-2147221500, ".xEMRDocumentsNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If (mvarSTValidations) Then Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentsNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 
 			mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -792,7 +792,7 @@ Public Class xEMRGlobal
 				Case Else
 					' As in xEMRDocuments.aKeyCase, other values raise only when mvarSTValidations
 					' is True and are otherwise written unchanged.
-					If (mvarSTValidations) Then Call Err.Raise(-2147221500, ".xEMRGlobal.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If (mvarSTValidations) Then Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGlobal.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 
 			mvarXMLElement.SetAttribute("KeyCase", Value)

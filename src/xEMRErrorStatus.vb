@@ -279,7 +279,7 @@ Public Class xEMRErrorStatus
                 Case Else
                     If modxResponseEMR0011VBn40.mvarSTValidations Then
                         
-                        Err.Raise(4 + vbObjectError, ".xEMRErrorStatus.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRErrorStatus.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                         
                     End If
                     

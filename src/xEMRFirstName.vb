@@ -200,7 +200,7 @@ Public Class xEMRFirstName
                     ' When mvarSTValidations is False an unknown value is stored as given; when
                     ' True the error comes before SetAttribute, so the old value stays.
                     If mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRFirstName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRFirstName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

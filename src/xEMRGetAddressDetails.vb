@@ -304,7 +304,7 @@ Public Class xEMRGetAddressDetails
             Select Case objValue
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRGetAddressDetails.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.localName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetAddressDetails.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.localName)
             End Select
             mvarXMLElement.setAttribute("KeyCase", CType(objValue, String))
         End Set

@@ -572,7 +572,7 @@ Public Class xEMRGetClause
                     If mvarSTValidations Then
                         ' Err.Raise leaves the setter at this point, so a rejected value is never
                         ' written to the attribute.
-                        Err.Raise(-2147221500, ".xEMRGetClause.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetClause.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

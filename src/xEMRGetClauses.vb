@@ -356,7 +356,7 @@ Public Property aKeyCase() As Object
       Case "Mixed"
       Case Else
         If (modxResponseEMR0011VBn40.mvarSTValidations = True) Then
-          Call Err.Raise(-2147221500, ".xEMRGetClauses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + Me.mvarXMLElement.LocalName)
+          Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetClauses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + Me.mvarXMLElement.LocalName)
         End If
     End Select
 

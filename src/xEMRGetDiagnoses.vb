@@ -336,7 +336,7 @@ Public Class xEMRGetDiagnoses
                     ' With validation on, the error is raised before SetAttribute, so the stored
                     ' value stays unchanged. With validation off, any value is written.
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRGetDiagnoses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetDiagnoses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     Else
                         'No error - store anyway
                     End If

@@ -389,7 +389,7 @@ Public Class xEMRGetDiagnosis
                 Case Else
                     ' Any other value raises error vbObjectError + 4 only when mvarSTValidations
                     ' is true.
-                    If (mvarSTValidations) Then Err.Raise(vbObjectError + 4, ".xEMRGetDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If (mvarSTValidations) Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             ' When validation is off, an unlisted value is stored unchanged.
             mvarXMLElement.SetAttribute("KeyCase", Value)

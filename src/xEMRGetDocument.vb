@@ -763,7 +763,7 @@ Public Class xEMRGetDocument
                     ' An invalid value raises error 4 + vbObjectError only when mvarSTValidations
                     ' is True. Otherwise any value is written unchecked.
                     If mvarSTValidations = True Then
-                        Err.Raise(4 + vbObjectError, _
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, _
                         ".xEMRGetDocument.aKeyCase", "Invalid enumeration" _
                         + " value '" _
                         + Value + "'" + " for element " _

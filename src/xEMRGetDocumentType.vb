@@ -429,7 +429,7 @@ Public Class xEMRGetDocumentType
 				Case "Upper"
 				Case "Mixed"
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRGetDocumentType.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetDocumentType.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			
 			mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -385,7 +385,7 @@ Public Class xEMRGetDocumentTypes
                     ' An invalid value raises error vbObjectError + 4 only when mvarSTValidations
                     ' is on; otherwise it is written anyway.
                     If mvarSTValidations Then _
-                        Err.Raise(vbObjectError + 4, ".xEMRGetDocumentTypes.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetDocumentTypes.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
 
             mvarXMLElement.SetAttribute("KeyCase", CStr(value))

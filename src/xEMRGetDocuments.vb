@@ -327,7 +327,7 @@ Public Class xEMRGetDocuments
 			Else
 				' The error is raised only while mvarSTValidations is on. Otherwise an
 				' unlisted value is still stored on the next line.
-				If modxResponseEMR0011VBn40.mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRGetDocuments.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+				If modxResponseEMR0011VBn40.mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetDocuments.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End If
 
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))

@@ -343,7 +343,7 @@ ProcError:
                 Case "Mixed"
                 Case Else
                     If (mvarSTValidations = True) Then
-                        Err.Raise(-2147221500, ".xEMRGetDraftDocumentsCount.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetDraftDocumentsCount.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -795,7 +795,7 @@ ProcError:
                 Case "Mixed"
                 Case Else
                     If (mvarSTValidations = True) Then
-                        Err.Raise(-2147221500, ".xEMRGetTranscribedDocumentsCount.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetTranscribedDocumentsCount.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -395,7 +395,7 @@ Public Class xEMRGetGroup
             Case Else
                 ' The check depends on the shared mvarSTValidations flag. When the flag is off,
                 ' any value is written.
-                If modxResponseEMR0011VBn40.mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRGetGroup.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
+                If modxResponseEMR0011VBn40.mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetGroup.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.LocalName)
         End Select
         ' Reached only when no error was raised. A rejected value leaves the old KeyCase in place.
         mvarXMLElement.SetAttribute("KeyCase", objValue)

@@ -344,7 +344,7 @@ Public Class xEMRGetGroups
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRGetGroups.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetGroups.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

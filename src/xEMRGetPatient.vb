@@ -424,7 +424,7 @@ End Sub
 
                 Case Else
                     If (mvarSTValidations) Then
-                        Err.Raise(vbObjectError + 4, ".xEMRGetPatient.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetPatient.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

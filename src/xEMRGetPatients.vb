@@ -358,7 +358,7 @@ Public Class xEMRGetPatients
                     If mvarSTValidations Then
                         ' The raise comes before SetAttribute, so a rejected value never
                         ' reaches the element.
-                        Err.Raise(-2147221500, ".xEMRGetPatients.aKeyCase", "Invalid enumeration value '" + Value + "'" + _
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetPatients.aKeyCase", "Invalid enumeration value '" + Value + "'" + _
                                     " for element " + mvarXMLElement.LocalName, Nothing, Nothing)
                     End If
             End Select

@@ -366,7 +366,7 @@ Public Sub New()
                             Case Else
                             If mvarSTValidations Then _
                             Err.Raise( _
-                            -2147221500, _
+                            vbObjectError + INVALIDENUMVALUE, _
                             ".xEMRGetPendingTranscribeDocumentsCount.aKeyCase", _
                             "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                         End Select
@@ -782,7 +782,7 @@ Public Sub New()
                             Case Else
                             If mvarSTValidations Then _
                             Err.Raise( _
-                            -2147221500, _
+                            vbObjectError + INVALIDENUMVALUE, _
                             ".xEMRAddOtherDocument.aKeyCase", _
                             "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                         End Select

@@ -418,7 +418,7 @@ Public Class xEMRGetProcedure
                     ' Any value other than Title, Lower, Upper or Mixed raises only when
                     ' mvarSTValidations is set. Otherwise the value is stored unchecked.
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRGetProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             ' This is reached for both accepted values and unchecked ones.

@@ -381,7 +381,7 @@ Public Class xEMRGetProcedures
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRGetProcedures.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetProcedures.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

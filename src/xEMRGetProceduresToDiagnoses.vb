@@ -313,7 +313,7 @@ Public Property aKeyCase() As Object
       Case "Title","Lower","Upper","Mixed"
       Case Else
         If mvarSTValidations = True Then
-           Err.Raise(-2147221500,".xEMRGetProceduresToDiagnoses.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+           Err.Raise(vbObjectError + INVALIDENUMVALUE,".xEMRGetProceduresToDiagnoses.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
         End If
       End Select
     

@@ -424,7 +424,7 @@ Public Class xEMRGetReport
                 Case "Mixed"
                 Case Else
                     If (mvarSTValidations) Then
-                        Err.Raise(vbObjectError + 4, ".xEMRGetReport.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetReport.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", CType(Value, String))

@@ -494,7 +494,7 @@ Public Class xEMRGetTemplate
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRGetTemplate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetTemplate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

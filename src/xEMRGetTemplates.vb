@@ -319,7 +319,7 @@ Case "Upper"
 Case "Mixed"
 Case Else
 If mvarSTValidations Then
-    Err.Raise(-2147221500, ".xEMRGetTemplates.aKeyCase", "Invalid enumeration value '" + Value + "'" _
+    Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetTemplates.aKeyCase", "Invalid enumeration value '" + Value + "'" _
         + " for element " + mvarXMLElement.LocalName)
 End If
 End Select

@@ -628,7 +628,7 @@ Public Class xEMRGetUser
 				Case Else
 					' Err.Raise throws, so an invalid value never reaches SetAttribute on this
 					' path, and the existing attribute stays as it was.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRGetUser.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetUser.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 		End Set

@@ -401,7 +401,7 @@ Public Class xEMRGetUsers
                     ' An invalid value raises only when mvarSTValidations is set. Otherwise it is
                     ' stored as given.
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRGetUsers.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetUsers.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 
                     End If
             End Select

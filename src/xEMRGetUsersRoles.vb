@@ -419,7 +419,7 @@ Public Class xEMRGetUsersRoles
                     ' An unknown value raises error -2147221500 only when mvarSTValidations is
                     ' true. Otherwise the unknown value is stored unchanged.
                     If [mvarSTValidations] Then
-                        Err.Raise(-2147221500, ".xEMRGetUsersRoles.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGetUsersRoles.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 

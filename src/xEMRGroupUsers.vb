@@ -214,7 +214,7 @@ Public Class xEMRGroupUsers
                 Case "Mixed"
                 Case Else
                     If modxResponseEMR0011VBn40.mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRGroupUsers.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGroupUsers.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 

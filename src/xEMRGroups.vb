@@ -147,7 +147,7 @@ Public Class xEMRGroups
             Call InitElement()
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
-                Case Else : If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRGroups.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                Case Else : If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGroups.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

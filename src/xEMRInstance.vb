@@ -175,7 +175,7 @@ Public Class xEMRInstance
             Select Case objValue
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRInstance.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.localName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRInstance.aKeyCase", "Invalid enumeration value '" + objValue + "'" + " for element " + mvarXMLElement.localName)
             End Select
             mvarXMLElement.setAttribute("KeyCase", CType(objValue, String))
         End Set

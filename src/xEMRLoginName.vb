@@ -210,7 +210,7 @@ Public Class xEMRLoginName
                 Case Else
                     ' Err.Raise throws, so a rejected value is never written by the SetAttribute
                     ' below.
-                    If mvarSTValidations = True Then Err.Raise(-2147221500, ".xEMRLoginName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRLoginName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
         End Set
@@ -466,7 +466,7 @@ Public Class xEMRDisplayName
 
                 Case "Mixed" 'code (modEMRProject 0017)
                 Case Else
-                    If mvarSTValidations = True Then Err.Raise(-2147221500, ".xEMRDisplayName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDisplayName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
         End Set
@@ -716,7 +716,7 @@ Public Class xEMRIdentifier
 
                 Case "Mixed" 'code (modEMRProject 0017)
                 Case Else
-                    If mvarSTValidations = True Then Err.Raise(-2147221500, ".xEMRIdentifier.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRIdentifier.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
         End Set
@@ -966,7 +966,7 @@ Public Class xEMRMRA
 
                 Case "Mixed" 'code (modEMRProject 0017)
                 Case Else
-                    If mvarSTValidations = True Then Err.Raise(-2147221500, ".xEMRMRA.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRMRA.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
         End Set

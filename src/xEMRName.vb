@@ -183,7 +183,7 @@ Private Sub GenerateXML()
         Case Else
           If mvarSTValidations Then
             'Invalid xEMRName aKeyCase enumeration value '  Value  ' for element  mvarXMLElement.LocalName
-            Err.Raise(-2147221500, ".xEMRName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+            Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
           End If
       End Select
       mvarXMLElement.SetAttribute("KeyCase", Value)

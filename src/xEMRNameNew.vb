@@ -184,7 +184,7 @@ Private Sub GenerateXML()
         Case Else
           If mvarSTValidations Then
             'Invalid xEMRNameNew aKeyCase enumeration value '  Value  ' for element  mvarXMLElement.LocalName
-            Err.Raise(-2147221500, ".xEMRNameNew.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+            Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRNameNew.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
           End If
       End Select
       mvarXMLElement.SetAttribute("KeyCase", Value)

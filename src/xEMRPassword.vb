@@ -166,7 +166,7 @@ Public Class xEMRPassword
 				Case Is = "Title", "Lower", "Upper", "Mixed"
 				Case Else
 					If mvarSTValidations Then
-						Call Err.Raise(-2147221500, ".xEMRPassword.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRPassword.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", value)

@@ -141,7 +141,7 @@ Case Else
 ' Values other than Title, Lower, Upper and Mixed raise only when mvarSTValidations is set;
 ' otherwise they are stored unchanged.
 If mvarSTValidations Then
-Err.Raise(-2147221500,".xEMRPatientNamespace.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+Err.Raise(vbObjectError + INVALIDENUMVALUE,".xEMRPatientNamespace.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 End If
 End Select
 mvarXMLElement.SetAttribute("KeyCase",value)
@@ -334,7 +334,7 @@ Case Else
 ' Values other than Title, Lower, Upper and Mixed raise only when mvarSTValidations is set;
 ' otherwise they are stored unchanged.
 If mvarSTValidations Then
-Err.Raise(-2147221500,".xEMRPatientID.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+Err.Raise(vbObjectError + INVALIDENUMVALUE,".xEMRPatientID.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 End If
 End Select
 mvarXMLElement.SetAttribute("KeyCase",value)
@@ -528,7 +528,7 @@ Case Else
 ' Values other than Title, Lower, Upper and Mixed raise only when mvarSTValidations is set;
 ' otherwise they are stored unchanged.
 If mvarSTValidations Then
-Err.Raise(-2147221500,".xEMRPatient.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+Err.Raise(vbObjectError + INVALIDENUMVALUE,".xEMRPatient.aKeyCase","Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 End If
 End Select
 mvarXMLElement.SetAttribute("KeyCase",value)

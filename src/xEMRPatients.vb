@@ -206,7 +206,7 @@ End Sub
 							Case "Title", "Lower", "Upper", "Mixed"
 								' Value OK
 							Case Else
-								If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRPatients.aKeyCase", _
+								If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRPatients.aKeyCase", _
 									"Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 						End Select
 						mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
@@ -506,7 +506,7 @@ End Sub
 							Case "Title", "Lower", "Upper", "Mixed"
 								' Value OK
 							Case Else
-								If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRPatientsNamespace.aKeyCase", _
+								If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRPatientsNamespace.aKeyCase", _
 									"Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 						End Select
 						mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
@@ -765,7 +765,7 @@ End Sub
 							Case "Title", "Lower", "Upper", "Mixed"
 								' Value OK
 							Case Else
-								If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRGroupNew.aKeyCase", _
+								If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGroupNew.aKeyCase", _
 									"Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 						End Select
 						mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
@@ -1021,7 +1021,7 @@ End Sub
 							Case "Title", "Lower", "Upper", "Mixed"
 								' Value OK
 							Case Else
-								If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRGroup.aKeyCase", _
+								If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRGroup.aKeyCase", _
 									"Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 						End Select
 						mvarXMLElement.SetAttribute("KeyCase", CStr(Value))

@@ -193,7 +193,7 @@ Public Property aKeyCase() As Object
 				' When validations are on, Err.Raise throws before SetAttribute, so the attribute
 				' keeps its previous value. When they are off, any value is stored unchanged.
 				If mvarSTValidations Then
-					Err.Raise(vbObjectError + 4, ".xEMRProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 				End If
 		End Select
 		' Runs for valid values and, when validations are off, for invalid ones too.
@@ -427,7 +427,7 @@ Public Property aKeyCase() As Object
 			Case "Mixed" 'Ok
 			Case Else
 				If mvarSTValidations Then
-					Err.Raise(vbObjectError + 4, ".xEMRCPT.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRCPT.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 				End If
 		End Select
 		mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -656,7 +656,7 @@ Public Property aKeyCase() As Object
 			Case "Mixed" 'Ok
 			Case Else
 				If mvarSTValidations Then
-					Err.Raise(vbObjectError + 4, ".xEMRNotes.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRNotes.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 				End If
 		End Select
 		mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -886,7 +886,7 @@ Public Property aKeyCase() As Object
 			Case "Mixed" 'Ok
 			Case Else
 				If mvarSTValidations Then
-					Err.Raise(vbObjectError + 4, ".xEMRCreatedDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRCreatedDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 				End If
 		End Select
 		mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -279,7 +279,7 @@ Public Class xEMRProcedureNew
                 Case Else
                     If modxResponseEMR0011VBn40.mvarSTValidations Then
                         
-                        Err.Raise(4 + vbObjectError, ".xEMRProcedureNew.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRProcedureNew.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                         
                     End If
                     

@@ -232,7 +232,7 @@ Public Class xEMRProceduresNamespace
                 Case "Mixed"
                 Case Else
                     If (mvarSTValidations) Then
-                        Call Err.Raise(vbObjectError + 4, ".xEMRProceduresNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRProceduresNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 
@@ -550,7 +550,7 @@ Public Class xEMRDiagnosisNew
                 Case "Mixed"
                 Case Else
                     If (mvarSTValidations) Then
-                        Call Err.Raise(vbObjectError + 4, ".xEMRDiagnosisNew.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDiagnosisNew.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 
@@ -864,7 +864,7 @@ Public Class xEMRDiagnosis
                 Case "Mixed"
                 Case Else
                     If (mvarSTValidations) Then
-                        Call Err.Raise(vbObjectError + 4, ".xEMRDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDiagnosis.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 
@@ -1178,7 +1178,7 @@ Public Class xEMRICD
                 Case "Mixed"
                 Case Else
                     If (mvarSTValidations) Then
-                        Call Err.Raise(vbObjectError + 4, ".xEMRICD.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRICD.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 

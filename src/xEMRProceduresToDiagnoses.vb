@@ -157,7 +157,7 @@ Public Class xEMRProceduresToDiagnoses
 				Case "Title", "Lower", "Upper", "Mixed"
 					'ok
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRProceduresToDiagnoses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRProceduresToDiagnoses.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)
 		End Set

@@ -179,7 +179,7 @@ Public Class xEMRProceduresToDiagnosesNamespace
                 Case Else
                     ' The error is raised only when mvarSTValidations is set. When it is not
                     ' set, an unlisted value is still stored by the next line.
-                    If mvarSTValidations Then Err.Raise(&H80040004, ".xEMRProceduresToDiagnosesNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRProceduresToDiagnosesNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
         End Set
@@ -400,7 +400,7 @@ Public Class xEMRDocumentTypeNew
                 Case Else
                     ' Unlisted values are rejected only when mvarSTValidations is set.
                     ' Otherwise they are stored.
-                    If mvarSTValidations Then Err.Raise(&H80040004, ".xEMRDocumentTypeNew.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentTypeNew.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
         End Set
@@ -616,7 +616,7 @@ Public Class xEMRDocumentType
                 Case Else
                     ' Unlisted values are rejected only when mvarSTValidations is set.
                     ' Otherwise they are stored.
-                    If mvarSTValidations Then Err.Raise(&H80040004, ".xEMRDocumentType.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentType.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
         End Set
@@ -832,7 +832,7 @@ Public Class xEMRDocumentTypes
                 Case Else
                     ' Unlisted values are rejected only when mvarSTValidations is set.
                     ' Otherwise they are stored.
-                    If mvarSTValidations Then Err.Raise(&H80040004, ".xEMRDocumentTypes.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentTypes.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
         End Set

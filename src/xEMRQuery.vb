@@ -261,7 +261,7 @@ Public Class xEMRQuery
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, ".xEMRQuery.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRQuery.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

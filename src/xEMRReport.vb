@@ -259,7 +259,7 @@ Public Class xEMRReport
 
                 Case Else
                     'Invalid Value
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRReport.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRReport.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
 
             mvarXMLElement.SetAttribute("KeyCase", CStr(Value))

@@ -207,7 +207,7 @@ Public Class xEMRReportNamespace
                 Case Else
                     ' Other values raise error vbObjectError + 4 only when mvarSTValidations is
                     ' set. Otherwise they are written unchanged by the next line.
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRReportNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRReportNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
 
@@ -477,7 +477,7 @@ Public Class xEMRDocumentsCount
                 Case Else
                     ' Values other than Title, Lower, Upper and Mixed raise only when
                     ' mvarSTValidations is set, and are written otherwise.
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRDocumentsCount.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDocumentsCount.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
 
@@ -744,7 +744,7 @@ Public Class xEMRAddressDetails
                 Case Else
                     ' Values other than Title, Lower, Upper and Mixed raise only when
                     ' mvarSTValidations is set, and are written otherwise.
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRAddressDetails.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddressDetails.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
 
@@ -1061,7 +1061,7 @@ Public Class xEMRAddressDetailsNamespace
                 Case Else
                     ' Values other than Title, Lower, Upper and Mixed raise only when
                     ' mvarSTValidations is set, and are written otherwise.
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRAddressDetailsNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRAddressDetailsNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", value)
 

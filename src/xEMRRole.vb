@@ -181,7 +181,7 @@ Public Class xEMRRole
                     ' With the shared validation flag off, an unknown value is not rejected and is
                     ' still written below.
                     If modxResponseEMR0011VBn40.mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRRole.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRRole.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 

@@ -162,7 +162,7 @@ Public Class xEMRSuffix
 				Case "Mixed"
 				Case Else
 					If mvarSTValidations = True Then
-						Err.Raise(-2147221500, ".xEMRSuffix.aKeyCase", "Invalid enumeration value '" & Value & "'" & " for element " & mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRSuffix.aKeyCase", "Invalid enumeration value '" & Value & "'" & " for element " & mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CType(Value, String))
@@ -358,7 +358,7 @@ Public Class xEMRDesignation
 				Case "Mixed"
 				Case Else
 					If mvarSTValidations = True Then
-						Err.Raise(-2147221500, ".xEMRDesignation.aKeyCase", "Invalid enumeration value '" & Value & "'" & " for element " & mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDesignation.aKeyCase", "Invalid enumeration value '" & Value & "'" & " for element " & mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CType(Value, String))
@@ -583,7 +583,7 @@ Public Class xEMRUserGroups
 				Case "Mixed"
 				Case Else
 					If mvarSTValidations = True Then
-						Err.Raise(-2147221500, ".xEMRUserGroups.aKeyCase", "Invalid enumeration value '" & Value & "'" & " for element " & mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUserGroups.aKeyCase", "Invalid enumeration value '" & Value & "'" & " for element " & mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CType(Value, String))

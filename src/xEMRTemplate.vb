@@ -177,7 +177,7 @@ Private Sub GenerateXML()
         Case Else
           If mvarSTValidations Then
             'Invalid xEMRTemplate aKeyCase enumeration value '  Value  ' for element  mvarXMLElement.LocalName
-            Err.Raise(-2147221500, ".xEMRTemplate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+            Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRTemplate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
           End If
       End Select
       mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -185,7 +185,7 @@ Public Class xEMRTemplates
                 ' is true. Otherwise they are stored unchanged.
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRTemplates.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRTemplates.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 #End If
@@ -460,7 +460,7 @@ Public Class xEMRTemplatesNamespace
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRTemplatesNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRTemplatesNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 #End If
@@ -710,7 +710,7 @@ Public Class xEMRCategory
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRCategory.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRCategory.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
 #End If

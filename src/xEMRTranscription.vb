@@ -180,7 +180,7 @@ Public Class xEMRTranscription
 				Case "Title", "Lower", "Upper", "Mixed"
 					' Continue below
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRTranscription.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRTranscription.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
 		End Set
@@ -394,7 +394,7 @@ Public Class xEMRSignature
 				Case "Title", "Lower", "Upper", "Mixed"
 					' Continue below
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRSignature.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRSignature.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
 		End Set
@@ -603,7 +603,7 @@ Public Class xEMRTranscriptionist
 				Case "Title", "Lower", "Upper", "Mixed"
 					' Continue below
 				Case Else
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRTranscriptionist.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRTranscriptionist.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
 		End Set

@@ -362,7 +362,7 @@ Public Class xEMRUpdateClause
 					' Any other value raises error vbObjectError + 4 only when mvarSTValidations
 					' is set. Otherwise it is written anyway by the next line.
 					If mvarSTValidations Then
-						Err.Raise(vbObjectError + 4, ".xEMRUpdateClause.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName, Nothing, Nothing)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdateClause.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName, Nothing, Nothing)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -304,7 +304,7 @@ Public Class xEMRUpdateDocumentType
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     If mvarSTValidations Then
-                        Err.Raise(vbObjectError + 4, ".xEMRUpdateDocumentType.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdateDocumentType.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             Call mvarXMLElement.SetAttribute("KeyCase", value)

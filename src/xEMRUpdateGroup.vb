@@ -406,7 +406,7 @@ Public Class xEMRUpdateGroup
                     ' With mvarSTValidations off, an invalid value is accepted silently and
                     ' written below.
                     If mvarSTValidations Then
-                        Err.Raise(-2147221500, _
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, _
                         ".xEMRUpdateGroup.aKeyCase", _
                         "Invalid enumeration value '" + _
                         Value + "'" + " for element " + mvarXMLElement.LocalName)

@@ -326,7 +326,7 @@ Public Class xEMRUpdatePatient
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRUpdatePatient.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdatePatient.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

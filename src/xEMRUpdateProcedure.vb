@@ -331,7 +331,7 @@ Public Class xEMRUpdateProcedure
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
                     If (mvarSTValidations) Then
-                        Err.Raise(-2147221500, ".xEMRUpdateProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdateProcedure.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
                     End If
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

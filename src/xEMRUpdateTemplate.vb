@@ -343,7 +343,7 @@ Public Class xEMRUpdateTemplate
 				Case Else
 					'' invalid enumeration value
 					If mvarSTValidations Then
-                           Err.Raise(vbObjectError + 4, ".xEMRUpdateTemplate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                           Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdateTemplate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))

@@ -350,7 +350,7 @@ Public Class xEMRUpdateUser
                 Case Else
                     ' An out-of-list value raises only when mvarSTValidations is set. Otherwise it
                     ' is stored as given below.
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xEMRUpdateUser.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.localName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdateUser.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.localName)
             End Select
             mvarXMLElement.setAttribute("KeyCase", Value)
         End Set

@@ -157,7 +157,7 @@ Public Class xEMRUpdatedDateTime
             Call InitElement()
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
-                Case Else : If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRUpdatedDateTime.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                Case Else : If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUpdatedDateTime.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

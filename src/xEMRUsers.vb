@@ -161,7 +161,7 @@ Public Class xEMRUsers
 				Case Is = "Title", "Lower", "Upper", "Mixed"
 				Case Else
 					If mvarSTValidations Then
-						Call Err.Raise(-2147221500, ".xEMRUsers.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUsers.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", value)

@@ -164,7 +164,7 @@ Public Class xEMRUsersNamespace
 				Case Is = "Title", "Lower", "Upper", "Mixed"
 				Case Else
 					If mvarSTValidations Then
-						Call Err.Raise(-2147221500, ".xEMRUsersNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Call Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUsersNamespace.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", value)

@@ -269,7 +269,7 @@ Public Class xEMRUsersRoles
 
                 Case Else
                     'Invalid Value
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRUsersRoles.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUsersRoles.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
 
             ' Reached for any value the Case Else does not raise on.
@@ -667,7 +667,7 @@ Public Class xEMRUsersRolesNamespace
 
                 Case Else
                     'Invalid Value
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xEMRUsersRolesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRUsersRolesNamespace.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
 
             mvarXMLElement.SetAttribute("KeyCase", CStr(Value))

@@ -208,7 +208,7 @@ Public Class xQueryEndDate
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then _
-                        Err.Raise(-2147221500, ".xQueryEndDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryEndDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set
@@ -486,7 +486,7 @@ Public Class xQuerySeeds
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then _
-                        Err.Raise(-2147221500, ".xQuerySeeds.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQuerySeeds.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set
@@ -876,7 +876,7 @@ Public Class xQuerySeed
                 Case "Mixed"
                 Case Else
                     If mvarSTValidations Then _
-                        Err.Raise(-2147221500, ".xQuerySeed.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                        Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQuerySeed.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

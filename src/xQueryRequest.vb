@@ -414,7 +414,7 @@ Public Class xQueryRequest
                 Case Else
                     ' The error is raised only while validation is switched on. Otherwise an
                     ' unlisted value passes through unchecked.
-                    If modxResponseEMR0011VBn40.mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xQueryRequest.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If modxResponseEMR0011VBn40.mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryRequest.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
 
             ' Reached for every value when validation is off, so the attribute may hold something

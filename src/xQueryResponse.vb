@@ -467,7 +467,7 @@ Public Class xQueryResponse
 					If modxResponseEMR0011VBn40.mvarSTValidations Then
 						' The error text concatenates value, so value has to be convertible to
 						' a string.
-						Err.Raise(-2147221500, ".xQueryResponse.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryResponse.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 

@@ -168,7 +168,7 @@ Public Class xQueryResultRecords
 				Case Else
 					' This raises only while mvarSTValidations is set; otherwise the unlisted
 					' value falls through and is still written to KeyCase below.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xQueryResultRecords.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryResultRecords.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
 		End Set
@@ -385,7 +385,7 @@ Public Class xQueryStart
 				Case Else
 					' This raises only while mvarSTValidations is set; otherwise the value is
 					' stored as given.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xQueryStart.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryStart.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
 		End Set
@@ -597,7 +597,7 @@ Public Class xQueryPage
 				Case Else
 					' This raises only while mvarSTValidations is set; otherwise the value is
 					' stored as given.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xQueryPage.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryPage.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
 		End Set
@@ -661,7 +661,7 @@ Public Class xQueryPage
 				Case Else
 					' Nothing and the empty string both fall into Case Else, so they are accepted
 					' only when mvarSTValidations is off.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xQueryPage.eText", "Invalid enumeration value '" & Value & "' for element " & mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryPage.eText", "Invalid enumeration value '" & Value & "' for element " & mvarXMLElement.LocalName)
 			End Select
 			' An empty string goes through InnerXml, which clears every child node; any other text
 			' goes through InnerText and is escaped on output, so "a<b" is written as "a&lt;b".
@@ -824,7 +824,7 @@ Public Class xQueryBeginDate
 				Case Else
 					' This raises only while mvarSTValidations is set; otherwise the value is
 					' stored as given.
-					If mvarSTValidations Then Err.Raise(-2147221500, ".xQueryBeginDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+					If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryBeginDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 			End Select
 			mvarXMLElement.SetAttribute("KeyCase", CStr(Value))
 		End Set

@@ -272,7 +272,7 @@ Public Property aKeyCase() As Object
         Case "Title", "Lower", "Upper", "Mixed"
         Case Else
           If mvarSTValidations Then
-            Err.Raise(vbObjectError + 4, ".xQueryTotalRecords.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+            Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryTotalRecords.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
           End If
     End Select
     mvarXMLElement.SetAttribute("KeyCase", Value)

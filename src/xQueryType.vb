@@ -217,7 +217,7 @@ Public Property aXML() As Object
           If mvarSTValidations Then
             ' Every enumeration failure uses code vbObjectError + 4. The Source string tells which
             ' property raised it.
-            Err.Raise(vbObjectError + 4, ".xQueryType.aXML", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+            Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryType.aXML", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
           End If
     End Select
     mvarXMLElement.SetAttribute("XML", Value)
@@ -324,7 +324,7 @@ Public Property aKeyCase() As Object
         Case "Title", "Lower", "Upper", "Mixed"
         Case Else
           If mvarSTValidations Then
-            Err.Raise(vbObjectError + 4, ".xQueryType.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+            Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryType.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
           End If
     End Select
     mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -427,7 +427,7 @@ Public Property vEnumeration() As String
             If mvarSTValidations Then
                 ' The Source reads ".xQueryType.eText", so callers matching on Source must use
                 ' that name.
-                Err.Raise(vbObjectError + 4, ".xQueryType.eText", "Invalid enumeration value '" & Value & "' for element " & mvarXMLElement.LocalName)
+                Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xQueryType.eText", "Invalid enumeration value '" & Value & "' for element " & mvarXMLElement.LocalName)
             End If
     End Select
     

@@ -1310,7 +1310,7 @@ Partial Public Class xResponseEMR
                     ' Any other value raises vbObjectError + 4 only when mvarSTValidations is set.
                     ' The raise happens before SetAttribute, so a rejected value is never stored.
                     ' With validation off, the value is stored unchecked.
-                    If mvarSTValidations Then Err.Raise(vbObjectError + 4, ".xResponseEMR.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xResponseEMR.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set

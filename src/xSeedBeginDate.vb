@@ -157,7 +157,7 @@ Public Property aKeyCase() As Object
 
    Case Else
     If mvarSTValidations = True Then
-     Err.Raise(-2147221500, ".xSeedBeginDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+     Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedBeginDate.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
     End If
   End Select
   mvarXMLElement.SetAttribute("KeyCase",Value)

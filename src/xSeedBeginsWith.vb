@@ -470,7 +470,7 @@ Public Class xSeedBeginsWith
 						' unchanged because the setter exits here. Example message for AndNot:
 						' Invalid enumeration value 'AndNot' for element BeginsWith. With
 						' validations off, the value is stored unchecked.
-						Err.Raise(vbObjectError + 4, ".xSeedBeginsWith.aConjunction", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedBeginsWith.aConjunction", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			
@@ -640,7 +640,7 @@ Public Class xSeedBeginsWith
 						' Raises only when mvarSTValidations is set; otherwise an invalid case
 						' value is written as given. Example: Invalid enumeration value 'Camel'
 						' for element BeginsWith.
-						Err.Raise(vbObjectError + 4, ".xSeedBeginsWith.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedBeginsWith.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			

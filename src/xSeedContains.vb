@@ -203,7 +203,7 @@ Public Class xSeedContains
                     ' The raise happens only when mvarSTValidations is true. Otherwise the value
                     ' outside the list is still written below. Matching uses the exact strings,
                     ' for example "And Not" with one space.
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xSeedContains.aConjunction", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedContains.aConjunction", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 
             End Select
             mvarXMLElement.SetAttribute("Conjunction", Value)
@@ -261,7 +261,7 @@ Public Class xSeedContains
                 ' list and validations are off.
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xSeedContains.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedContains.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)
@@ -523,7 +523,7 @@ Public Class xSeedDateRange
                 Case "And", "Or", "And Not", "Or Not", "Stop"
                 Case Else
                     ' The value outside the list is still written when mvarSTValidations is false.
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xSeedDateRange.aConjunction", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedDateRange.aConjunction", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 
             End Select
             mvarXMLElement.SetAttribute("Conjunction", Value)
@@ -579,7 +579,7 @@ Public Class xSeedDateRange
             Select Case Value
                 Case "Title", "Lower", "Upper", "Mixed"
                 Case Else
-                    If mvarSTValidations Then Err.Raise(-2147221500, ".xSeedDateRange.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
+                    If mvarSTValidations Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedDateRange.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
 
             End Select
             mvarXMLElement.SetAttribute("KeyCase", Value)

@@ -697,7 +697,7 @@ Public Class xSeedExact
 						' before the attribute is written. With validations off, an invalid value
 						' is stored like a valid one. Example message: Invalid enumeration value
 						' 'Camel' for element Exact.
-						Err.Raise(vbObjectError + 4, ".xSeedExact.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
+						Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xSeedExact.aKeyCase", "Invalid enumeration value '" + value + "'" + " for element " + mvarXMLElement.LocalName)
 					End If
 			End Select
 			
