@@ -352,10 +352,9 @@ Public Class xEMRGetReport
         End Get
         Set(Value)
             InitElement()
-            Dim enval = Value
             ' The untyped value is converted to a string before storing. For example, setting 42
             ' stores "42", and reading it back returns the string "42".
-            mvarXMLElement.SetAttribute("ID", CType(enval, String))
+            mvarXMLElement.SetAttribute("ID", CType(Value, String))
         End Set
     End Property
 
@@ -369,8 +368,7 @@ Public Class xEMRGetReport
         End Get
         Set(Value)
             InitElement()
-            Dim enval = Value
-            mvarXMLElement.SetAttribute("Class", CType(enval, String))
+            mvarXMLElement.SetAttribute("Class", CType(Value, String))
         End Set
     End Property
 
@@ -384,8 +382,7 @@ Public Class xEMRGetReport
         End Get
         Set(Value)
             InitElement()
-            Dim enval = Value
-            mvarXMLElement.SetAttribute("Alias", CType(enval, String))
+            mvarXMLElement.SetAttribute("Alias", CType(Value, String))
         End Set
     End Property
 
@@ -399,8 +396,7 @@ Public Class xEMRGetReport
         End Get
         Set(Value)
             InitElement()
-            Dim enval = Value
-            mvarXMLElement.SetAttribute("Key", CType(enval, String))
+            mvarXMLElement.SetAttribute("Key", CType(Value, String))
         End Set
     End Property
 
@@ -441,8 +437,7 @@ Public Class xEMRGetReport
         End Get
         Set(Value)
             InitElement()
-            Dim enval = Value
-            mvarXMLElement.SetAttribute("Type", CType(enval, String))
+            mvarXMLElement.SetAttribute("Type", CType(Value, String))
         End Set
     End Property
 
@@ -456,8 +451,7 @@ Public Class xEMRGetReport
         End Get
         Set(Value)
             InitElement()
-            Dim enval = Value
-            mvarXMLElement.SetAttribute("Subtype", CType(enval, String))
+            mvarXMLElement.SetAttribute("Subtype", CType(Value, String))
         End Set
     End Property
 
@@ -471,8 +465,7 @@ Public Class xEMRGetReport
         End Get
         Set(Value)
             InitElement()
-            Dim enval = Value
-            mvarXMLElement.SetAttribute("href", CType(enval, String))
+            mvarXMLElement.SetAttribute("href", CType(Value, String))
         End Set
     End Property
 
