@@ -59,9 +59,7 @@ Public Class xEMRLoginName
     ''' </summary>
     Public ReadOnly Property xmlNode() As XmlElement
         Get
-            'Added/Replaced code (modEMRProject 0008) - Begin
             GenerateXML()
-            'Added/Replaced code (modEMRProject 0008) - End
             xmlNode = mvarXMLElement
         End Get
     End Property
@@ -95,12 +93,10 @@ Public Class xEMRLoginName
         ' also be set before the first InitElement, because an element's name and namespace are
         ' fixed when it is created.
         InitDOM()
-        'Added/Replaced by code (modEMRProject 0008) - Begin
-        mvarNamespacePrefix = "EMR"  'code (modEMRProject 0008)
+        mvarNamespacePrefix = "EMR"
         mvarNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsSchemaName = "LoginName"
-        'Added/Replaced by code (modEMRProject 0008) - End
     End Sub
 
     Private Sub InitDOM()
@@ -114,7 +110,7 @@ Public Class xEMRLoginName
     ''' LoadXMLNode do not survive a read of xmlNode.
     ''' </summary>
     Private Sub GenerateXML()
-        Dim objXMLAttribute As XmlAttribute 'Added code (modEMRProject 0009)
+        Dim objXMLAttribute As XmlAttribute
 
         InitElement()
 
@@ -125,10 +121,10 @@ Public Class xEMRLoginName
         Next objChild
         objChildList = Nothing
 
-        Dim objChildNode As XmlNode 'Added code (modEMRProject 0010)
+        Dim objChildNode As XmlNode
 
-        objChildNode = Nothing 'code (modEMRProject 0012)
-        objXMLAttribute = Nothing 'code (modEMRProject 0013)
+        objChildNode = Nothing
+        objXMLAttribute = Nothing
     End Sub
 
     Private Sub LoadNodes()
@@ -143,13 +139,13 @@ Public Class xEMRLoginName
             InitElement()
             ' GetAttribute returns an empty string, not Nothing, when the attribute is missing, so
             ' unset attributes read as "".
-            aID = mvarXMLElement.GetAttribute("ID") 'Modified code (modEMRProject 0015)
+            aID = mvarXMLElement.GetAttribute("ID")
         End Get
         Set(ByVal Value As Object)
             InitElement()
             ' Attributes are written with no namespace. Under Option Strict Off the Object value
             ' is converted to String at run time, so a value that cannot convert fails here.
-            mvarXMLElement.SetAttribute("ID", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("ID", Value)
         End Set
     End Property
 
@@ -157,11 +153,11 @@ Public Class xEMRLoginName
     Public Property aClass() As Object
         Get
             InitElement()
-            aClass = mvarXMLElement.GetAttribute("Class") 'Modified code (modEMRProject 0015)
+            aClass = mvarXMLElement.GetAttribute("Class")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Class", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Class", Value)
         End Set
     End Property
 
@@ -169,11 +165,11 @@ Public Class xEMRLoginName
     Public Property aAlias() As Object
         Get
             InitElement()
-            aAlias = mvarXMLElement.GetAttribute("Alias") 'Modified code (modEMRProject 0015)
+            aAlias = mvarXMLElement.GetAttribute("Alias")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Alias", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Alias", Value)
         End Set
     End Property
 
@@ -181,11 +177,11 @@ Public Class xEMRLoginName
     Public Property aKey() As Object
         Get
             InitElement()
-            aKey = mvarXMLElement.GetAttribute("Key") 'Modified code (modEMRProject 0015)
+            aKey = mvarXMLElement.GetAttribute("Key")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Key", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Key", Value)
         End Set
     End Property
 
@@ -193,26 +189,26 @@ Public Class xEMRLoginName
     Public Property aKeyCase() As Object
         Get
             InitElement()
-            aKeyCase = mvarXMLElement.GetAttribute("KeyCase") 'Modified code (modEMRProject 0015)
+            aKeyCase = mvarXMLElement.GetAttribute("KeyCase")
         End Get
         Set(ByVal Value As Object)
             InitElement()
             ' Only Title, Lower, Upper and Mixed are accepted. Other values raise an error only
             ' while mvarSTValidations is True; otherwise they are stored unchanged.
             Select Case Value
-                Case "Title" 'code (modEMRProject 0017)
+                Case "Title"
 
-                Case "Lower" 'code (modEMRProject 0017)
+                Case "Lower"
 
-                Case "Upper" 'code (modEMRProject 0017)
+                Case "Upper"
 
-                Case "Mixed" 'code (modEMRProject 0017)
+                Case "Mixed"
                 Case Else
                     ' Err.Raise throws, so a rejected value is never written by the SetAttribute
                     ' below.
-                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRLoginName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRLoginName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
-            mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set
     End Property
 
@@ -220,11 +216,11 @@ Public Class xEMRLoginName
     Public Property aType() As Object
         Get
             InitElement()
-            aType = mvarXMLElement.GetAttribute("Type") 'Modified code (modEMRProject 0015)
+            aType = mvarXMLElement.GetAttribute("Type")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Type", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Type", Value)
         End Set
     End Property
 
@@ -232,11 +228,11 @@ Public Class xEMRLoginName
     Public Property aSubtype() As Object
         Get
             InitElement()
-            aSubtype = mvarXMLElement.GetAttribute("Subtype") 'Modified code (modEMRProject 0015)
+            aSubtype = mvarXMLElement.GetAttribute("Subtype")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Subtype", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Subtype", Value)
         End Set
     End Property
 
@@ -244,11 +240,11 @@ Public Class xEMRLoginName
     Public Property ahref() As Object
         Get
             InitElement()
-            ahref = mvarXMLElement.GetAttribute("href") 'Modified code (modEMRProject 0015)
+            ahref = mvarXMLElement.GetAttribute("href")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("href", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("href", Value)
         End Set
     End Property
 
@@ -264,25 +260,25 @@ Public Class xEMRLoginName
             InitElement()
             ' mvarIsEmpty records whether the last value was an empty string. Nothing counts as
             ' not empty and takes the InnerText path.
-            If Not Value Is Nothing Then 'code (modEMRProject 0020)
-                If Value.Length = 0 Or Value = "" Then 'code (modEMRProject 0020)
-                    mvarIsEmpty = True 'code (modEMRProject 0020)
-                Else 'code (modEMRProject 0020)
-                    mvarIsEmpty = False 'code (modEMRProject 0020)
+            If Not Value Is Nothing Then
+                If Value.Length = 0 Or Value = "" Then
+                    mvarIsEmpty = True
+                Else
+                    mvarIsEmpty = False
                 End If
-            Else 'code (modEMRProject 0020)
-                mvarIsEmpty = False 'code (modEMRProject 0020)
-            End If 'code (modEMRProject 0020)
+            Else
+                mvarIsEmpty = False
+            End If
 
-            If mvarIsEmpty = True Then 'code (modEMRProject 0020)
+            If mvarIsEmpty = True Then
                 ' Setting InnerXml to "" removes every child node and leaves the element with no
                 ' content at all.
-                mvarXMLElement.InnerXml = Value 'code (modEMRProject 0020)
+                mvarXMLElement.InnerXml = Value
             Else
                 ' InnerText escapes markup characters, so a value like "a<b" is stored as text,
                 ' not parsed. It also replaces any existing children.
-                mvarXMLElement.InnerText = Value 'Modified code (modEMRProject 0019)
-            End If 'code (modEMRProject 0020)
+                mvarXMLElement.InnerText = Value
+            End If
         End Set
     End Property
 
@@ -333,9 +329,7 @@ Public Class xEMRDisplayName
     ''' </summary>
     Public ReadOnly Property xmlNode() As XmlElement
         Get
-            'Added/Replaced code (modEMRProject 0008) - Begin
             GenerateXML()
-            'Added/Replaced code (modEMRProject 0008) - End
             xmlNode = mvarXMLElement
         End Get
     End Property
@@ -363,12 +357,10 @@ Public Class xEMRDisplayName
     Public Sub New()
         MyBase.New()
         InitDOM()
-        'Added/Replaced by code (modEMRProject 0008) - Begin
-        mvarNamespacePrefix = "EMR"  'code (modEMRProject 0008)
+        mvarNamespacePrefix = "EMR"
         mvarNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsSchemaName = "DisplayName"
-        'Added/Replaced by code (modEMRProject 0008) - End
     End Sub
 
     Private Sub InitDOM()
@@ -377,7 +369,7 @@ Public Class xEMRDisplayName
 
 
     Private Sub GenerateXML()
-        Dim objXMLAttribute As XmlAttribute 'Added code (modEMRProject 0009)
+        Dim objXMLAttribute As XmlAttribute
 
         InitElement()
 
@@ -389,10 +381,10 @@ Public Class xEMRDisplayName
         Next objChild
         objChildList = Nothing
 
-        Dim objChildNode As XmlNode 'Added code (modEMRProject 0010)
+        Dim objChildNode As XmlNode
 
-        objChildNode = Nothing 'code (modEMRProject 0012)
-        objXMLAttribute = Nothing 'code (modEMRProject 0013)
+        objChildNode = Nothing
+        objXMLAttribute = Nothing
     End Sub
 
     Private Sub LoadNodes()
@@ -403,11 +395,11 @@ Public Class xEMRDisplayName
     Public Property aID() As Object
         Get
             InitElement()
-            aID = mvarXMLElement.GetAttribute("ID") 'Modified code (modEMRProject 0015)
+            aID = mvarXMLElement.GetAttribute("ID")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("ID", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("ID", Value)
         End Set
     End Property
 
@@ -415,11 +407,11 @@ Public Class xEMRDisplayName
     Public Property aClass() As Object
         Get
             InitElement()
-            aClass = mvarXMLElement.GetAttribute("Class") 'Modified code (modEMRProject 0015)
+            aClass = mvarXMLElement.GetAttribute("Class")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Class", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Class", Value)
         End Set
     End Property
 
@@ -427,11 +419,11 @@ Public Class xEMRDisplayName
     Public Property aAlias() As Object
         Get
             InitElement()
-            aAlias = mvarXMLElement.GetAttribute("Alias") 'Modified code (modEMRProject 0015)
+            aAlias = mvarXMLElement.GetAttribute("Alias")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Alias", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Alias", Value)
         End Set
     End Property
 
@@ -439,11 +431,11 @@ Public Class xEMRDisplayName
     Public Property aKey() As Object
         Get
             InitElement()
-            aKey = mvarXMLElement.GetAttribute("Key") 'Modified code (modEMRProject 0015)
+            aKey = mvarXMLElement.GetAttribute("Key")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Key", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Key", Value)
         End Set
     End Property
 
@@ -451,24 +443,24 @@ Public Class xEMRDisplayName
     Public Property aKeyCase() As Object
         Get
             InitElement()
-            aKeyCase = mvarXMLElement.GetAttribute("KeyCase") 'Modified code (modEMRProject 0015)
+            aKeyCase = mvarXMLElement.GetAttribute("KeyCase")
         End Get
         Set(ByVal Value As Object)
             InitElement()
             ' Only Title, Lower, Upper and Mixed pass. Other values raise an error only while
             ' mvarSTValidations is True and are otherwise stored.
             Select Case Value
-                Case "Title" 'code (modEMRProject 0017)
+                Case "Title"
 
-                Case "Lower" 'code (modEMRProject 0017)
+                Case "Lower"
 
-                Case "Upper" 'code (modEMRProject 0017)
+                Case "Upper"
 
-                Case "Mixed" 'code (modEMRProject 0017)
+                Case "Mixed"
                 Case Else
-                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDisplayName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRDisplayName.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
-            mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set
     End Property
 
@@ -476,11 +468,11 @@ Public Class xEMRDisplayName
     Public Property aType() As Object
         Get
             InitElement()
-            aType = mvarXMLElement.GetAttribute("Type") 'Modified code (modEMRProject 0015)
+            aType = mvarXMLElement.GetAttribute("Type")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Type", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Type", Value)
         End Set
     End Property
 
@@ -488,11 +480,11 @@ Public Class xEMRDisplayName
     Public Property aSubtype() As Object
         Get
             InitElement()
-            aSubtype = mvarXMLElement.GetAttribute("Subtype") 'Modified code (modEMRProject 0015)
+            aSubtype = mvarXMLElement.GetAttribute("Subtype")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Subtype", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Subtype", Value)
         End Set
     End Property
 
@@ -500,11 +492,11 @@ Public Class xEMRDisplayName
     Public Property ahref() As Object
         Get
             InitElement()
-            ahref = mvarXMLElement.GetAttribute("href") 'Modified code (modEMRProject 0015)
+            ahref = mvarXMLElement.GetAttribute("href")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("href", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("href", Value)
         End Set
     End Property
 
@@ -516,23 +508,23 @@ Public Class xEMRDisplayName
         End Get
         Set(ByVal Value As String)
             InitElement()
-            If Not Value Is Nothing Then 'code (modEMRProject 0020)
-                If Value.Length = 0 Or Value = "" Then 'code (modEMRProject 0020)
-                    mvarIsEmpty = True 'code (modEMRProject 0020)
-                Else 'code (modEMRProject 0020)
-                    mvarIsEmpty = False 'code (modEMRProject 0020)
+            If Not Value Is Nothing Then
+                If Value.Length = 0 Or Value = "" Then
+                    mvarIsEmpty = True
+                Else
+                    mvarIsEmpty = False
                 End If
-            Else 'code (modEMRProject 0020)
-                mvarIsEmpty = False 'code (modEMRProject 0020)
-            End If 'code (modEMRProject 0020)
+            Else
+                mvarIsEmpty = False
+            End If
 
             ' An empty string goes through InnerXml, so no child node is left. Anything else,
             ' including Nothing, goes through InnerText, which escapes markup.
-            If mvarIsEmpty = True Then 'code (modEMRProject 0020)
-                mvarXMLElement.InnerXml = Value 'code (modEMRProject 0020)
+            If mvarIsEmpty = True Then
+                mvarXMLElement.InnerXml = Value
             Else
-                mvarXMLElement.InnerText = Value 'Modified code (modEMRProject 0019)
-            End If 'code (modEMRProject 0020)
+                mvarXMLElement.InnerText = Value
+            End If
         End Set
     End Property
 
@@ -583,9 +575,7 @@ Public Class xEMRIdentifier
     ''' </summary>
     Public ReadOnly Property xmlNode() As XmlElement
         Get
-            'Added/Replaced code (modEMRProject 0008) - Begin
             GenerateXML()
-            'Added/Replaced code (modEMRProject 0008) - End
             xmlNode = mvarXMLElement
         End Get
     End Property
@@ -613,12 +603,10 @@ Public Class xEMRIdentifier
     Public Sub New()
         MyBase.New()
         InitDOM()
-        'Added/Replaced by code (modEMRProject 0008) - Begin
-        mvarNamespacePrefix = "EMR"  'code (modEMRProject 0008)
+        mvarNamespacePrefix = "EMR"
         mvarNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsSchemaName = "Identifier"
-        'Added/Replaced by code (modEMRProject 0008) - End
     End Sub
 
     Private Sub InitDOM()
@@ -627,7 +615,7 @@ Public Class xEMRIdentifier
 
 
     Private Sub GenerateXML()
-        Dim objXMLAttribute As XmlAttribute 'Added code (modEMRProject 0009)
+        Dim objXMLAttribute As XmlAttribute
 
         InitElement()
 
@@ -639,10 +627,10 @@ Public Class xEMRIdentifier
         Next objChild
         objChildList = Nothing
 
-        Dim objChildNode As XmlNode 'Added code (modEMRProject 0010)
+        Dim objChildNode As XmlNode
 
-        objChildNode = Nothing 'code (modEMRProject 0012)
-        objXMLAttribute = Nothing 'code (modEMRProject 0013)
+        objChildNode = Nothing
+        objXMLAttribute = Nothing
     End Sub
 
     Private Sub LoadNodes()
@@ -653,11 +641,11 @@ Public Class xEMRIdentifier
     Public Property aID() As Object
         Get
             InitElement()
-            aID = mvarXMLElement.GetAttribute("ID") 'Modified code (modEMRProject 0015)
+            aID = mvarXMLElement.GetAttribute("ID")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("ID", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("ID", Value)
         End Set
     End Property
 
@@ -665,11 +653,11 @@ Public Class xEMRIdentifier
     Public Property aClass() As Object
         Get
             InitElement()
-            aClass = mvarXMLElement.GetAttribute("Class") 'Modified code (modEMRProject 0015)
+            aClass = mvarXMLElement.GetAttribute("Class")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Class", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Class", Value)
         End Set
     End Property
 
@@ -677,11 +665,11 @@ Public Class xEMRIdentifier
     Public Property aAlias() As Object
         Get
             InitElement()
-            aAlias = mvarXMLElement.GetAttribute("Alias") 'Modified code (modEMRProject 0015)
+            aAlias = mvarXMLElement.GetAttribute("Alias")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Alias", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Alias", Value)
         End Set
     End Property
 
@@ -689,11 +677,11 @@ Public Class xEMRIdentifier
     Public Property aKey() As Object
         Get
             InitElement()
-            aKey = mvarXMLElement.GetAttribute("Key") 'Modified code (modEMRProject 0015)
+            aKey = mvarXMLElement.GetAttribute("Key")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Key", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Key", Value)
         End Set
     End Property
 
@@ -701,24 +689,24 @@ Public Class xEMRIdentifier
     Public Property aKeyCase() As Object
         Get
             InitElement()
-            aKeyCase = mvarXMLElement.GetAttribute("KeyCase") 'Modified code (modEMRProject 0015)
+            aKeyCase = mvarXMLElement.GetAttribute("KeyCase")
         End Get
         Set(ByVal Value As Object)
             InitElement()
             ' Only Title, Lower, Upper and Mixed pass. Other values raise an error only while
             ' mvarSTValidations is True and are otherwise stored.
             Select Case Value
-                Case "Title" 'code (modEMRProject 0017)
+                Case "Title"
 
-                Case "Lower" 'code (modEMRProject 0017)
+                Case "Lower"
 
-                Case "Upper" 'code (modEMRProject 0017)
+                Case "Upper"
 
-                Case "Mixed" 'code (modEMRProject 0017)
+                Case "Mixed"
                 Case Else
-                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRIdentifier.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRIdentifier.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
-            mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set
     End Property
 
@@ -726,11 +714,11 @@ Public Class xEMRIdentifier
     Public Property aType() As Object
         Get
             InitElement()
-            aType = mvarXMLElement.GetAttribute("Type") 'Modified code (modEMRProject 0015)
+            aType = mvarXMLElement.GetAttribute("Type")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Type", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Type", Value)
         End Set
     End Property
 
@@ -738,11 +726,11 @@ Public Class xEMRIdentifier
     Public Property aSubtype() As Object
         Get
             InitElement()
-            aSubtype = mvarXMLElement.GetAttribute("Subtype") 'Modified code (modEMRProject 0015)
+            aSubtype = mvarXMLElement.GetAttribute("Subtype")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Subtype", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Subtype", Value)
         End Set
     End Property
 
@@ -750,11 +738,11 @@ Public Class xEMRIdentifier
     Public Property ahref() As Object
         Get
             InitElement()
-            ahref = mvarXMLElement.GetAttribute("href") 'Modified code (modEMRProject 0015)
+            ahref = mvarXMLElement.GetAttribute("href")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("href", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("href", Value)
         End Set
     End Property
 
@@ -766,23 +754,23 @@ Public Class xEMRIdentifier
         End Get
         Set(ByVal Value As String)
             InitElement()
-            If Not Value Is Nothing Then 'code (modEMRProject 0020)
-                If Value.Length = 0 Or Value = "" Then 'code (modEMRProject 0020)
-                    mvarIsEmpty = True 'code (modEMRProject 0020)
-                Else 'code (modEMRProject 0020)
-                    mvarIsEmpty = False 'code (modEMRProject 0020)
+            If Not Value Is Nothing Then
+                If Value.Length = 0 Or Value = "" Then
+                    mvarIsEmpty = True
+                Else
+                    mvarIsEmpty = False
                 End If
-            Else 'code (modEMRProject 0020)
-                mvarIsEmpty = False 'code (modEMRProject 0020)
-            End If 'code (modEMRProject 0020)
+            Else
+                mvarIsEmpty = False
+            End If
 
             ' An empty string goes through InnerXml, so no child node is left. Anything else,
             ' including Nothing, goes through InnerText, which escapes markup.
-            If mvarIsEmpty = True Then 'code (modEMRProject 0020)
-                mvarXMLElement.InnerXml = Value 'code (modEMRProject 0020)
+            If mvarIsEmpty = True Then
+                mvarXMLElement.InnerXml = Value
             Else
-                mvarXMLElement.InnerText = Value 'Modified code (modEMRProject 0019)
-            End If 'code (modEMRProject 0020)
+                mvarXMLElement.InnerText = Value
+            End If
         End Set
     End Property
 
@@ -833,9 +821,7 @@ Public Class xEMRMRA
     ''' </summary>
     Public ReadOnly Property xmlNode() As XmlElement
         Get
-            'Added/Replaced code (modEMRProject 0008) - Begin
             GenerateXML()
-            'Added/Replaced code (modEMRProject 0008) - End
             xmlNode = mvarXMLElement
         End Get
     End Property
@@ -863,12 +849,10 @@ Public Class xEMRMRA
     Public Sub New()
         MyBase.New()
         InitDOM()
-        'Added/Replaced by code (modEMRProject 0008) - Begin
-        mvarNamespacePrefix = "EMR"  'code (modEMRProject 0008)
+        mvarNamespacePrefix = "EMR"
         mvarNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsNamespace = "http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"
         mvarClsSchemaName = "MRA"
-        'Added/Replaced by code (modEMRProject 0008) - End
     End Sub
 
     Private Sub InitDOM()
@@ -877,7 +861,7 @@ Public Class xEMRMRA
 
 
     Private Sub GenerateXML()
-        Dim objXMLAttribute As XmlAttribute 'Added code (modEMRProject 0009)
+        Dim objXMLAttribute As XmlAttribute
 
         InitElement()
 
@@ -889,10 +873,10 @@ Public Class xEMRMRA
         Next objChild
         objChildList = Nothing
 
-        Dim objChildNode As XmlNode 'Added code (modEMRProject 0010)
+        Dim objChildNode As XmlNode
 
-        objChildNode = Nothing 'code (modEMRProject 0012)
-        objXMLAttribute = Nothing 'code (modEMRProject 0013)
+        objChildNode = Nothing
+        objXMLAttribute = Nothing
     End Sub
 
     Private Sub LoadNodes()
@@ -903,11 +887,11 @@ Public Class xEMRMRA
     Public Property aID() As Object
         Get
             InitElement()
-            aID = mvarXMLElement.GetAttribute("ID") 'Modified code (modEMRProject 0015)
+            aID = mvarXMLElement.GetAttribute("ID")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("ID", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("ID", Value)
         End Set
     End Property
 
@@ -915,11 +899,11 @@ Public Class xEMRMRA
     Public Property aClass() As Object
         Get
             InitElement()
-            aClass = mvarXMLElement.GetAttribute("Class") 'Modified code (modEMRProject 0015)
+            aClass = mvarXMLElement.GetAttribute("Class")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Class", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Class", Value)
         End Set
     End Property
 
@@ -927,11 +911,11 @@ Public Class xEMRMRA
     Public Property aAlias() As Object
         Get
             InitElement()
-            aAlias = mvarXMLElement.GetAttribute("Alias") 'Modified code (modEMRProject 0015)
+            aAlias = mvarXMLElement.GetAttribute("Alias")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Alias", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Alias", Value)
         End Set
     End Property
 
@@ -939,11 +923,11 @@ Public Class xEMRMRA
     Public Property aKey() As Object
         Get
             InitElement()
-            aKey = mvarXMLElement.GetAttribute("Key") 'Modified code (modEMRProject 0015)
+            aKey = mvarXMLElement.GetAttribute("Key")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Key", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Key", Value)
         End Set
     End Property
 
@@ -951,24 +935,24 @@ Public Class xEMRMRA
     Public Property aKeyCase() As Object
         Get
             InitElement()
-            aKeyCase = mvarXMLElement.GetAttribute("KeyCase") 'Modified code (modEMRProject 0015)
+            aKeyCase = mvarXMLElement.GetAttribute("KeyCase")
         End Get
         Set(ByVal Value As Object)
             InitElement()
             ' Only Title, Lower, Upper and Mixed pass. Other values raise an error only while
             ' mvarSTValidations is True and are otherwise stored.
             Select Case Value
-                Case "Title" 'code (modEMRProject 0017)
+                Case "Title"
 
-                Case "Lower" 'code (modEMRProject 0017)
+                Case "Lower"
 
-                Case "Upper" 'code (modEMRProject 0017)
+                Case "Upper"
 
-                Case "Mixed" 'code (modEMRProject 0017)
+                Case "Mixed"
                 Case Else
-                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRMRA.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName) 'Modified code (modEMRProject 0016)
+                    If mvarSTValidations = True Then Err.Raise(vbObjectError + INVALIDENUMVALUE, ".xEMRMRA.aKeyCase", "Invalid enumeration value '" + Value + "'" + " for element " + mvarXMLElement.LocalName)
             End Select
-            mvarXMLElement.SetAttribute("KeyCase", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("KeyCase", Value)
         End Set
     End Property
 
@@ -976,11 +960,11 @@ Public Class xEMRMRA
     Public Property aType() As Object
         Get
             InitElement()
-            aType = mvarXMLElement.GetAttribute("Type") 'Modified code (modEMRProject 0015)
+            aType = mvarXMLElement.GetAttribute("Type")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Type", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Type", Value)
         End Set
     End Property
 
@@ -988,11 +972,11 @@ Public Class xEMRMRA
     Public Property aSubtype() As Object
         Get
             InitElement()
-            aSubtype = mvarXMLElement.GetAttribute("Subtype") 'Modified code (modEMRProject 0015)
+            aSubtype = mvarXMLElement.GetAttribute("Subtype")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("Subtype", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("Subtype", Value)
         End Set
     End Property
 
@@ -1000,11 +984,11 @@ Public Class xEMRMRA
     Public Property ahref() As Object
         Get
             InitElement()
-            ahref = mvarXMLElement.GetAttribute("href") 'Modified code (modEMRProject 0015)
+            ahref = mvarXMLElement.GetAttribute("href")
         End Get
         Set(ByVal Value As Object)
             InitElement()
-            mvarXMLElement.SetAttribute("href", Value) 'Modified code (modEMRProject 0015)
+            mvarXMLElement.SetAttribute("href", Value)
         End Set
     End Property
 
@@ -1016,23 +1000,23 @@ Public Class xEMRMRA
         End Get
         Set(ByVal Value As String)
             InitElement()
-            If Not Value Is Nothing Then 'code (modEMRProject 0020)
-                If Value.Length = 0 Or Value = "" Then 'code (modEMRProject 0020)
-                    mvarIsEmpty = True 'code (modEMRProject 0020)
-                Else 'code (modEMRProject 0020)
-                    mvarIsEmpty = False 'code (modEMRProject 0020)
+            If Not Value Is Nothing Then
+                If Value.Length = 0 Or Value = "" Then
+                    mvarIsEmpty = True
+                Else
+                    mvarIsEmpty = False
                 End If
-            Else 'code (modEMRProject 0020)
-                mvarIsEmpty = False 'code (modEMRProject 0020)
-            End If 'code (modEMRProject 0020)
+            Else
+                mvarIsEmpty = False
+            End If
 
             ' An empty string goes through InnerXml, so no child node is left. Anything else,
             ' including Nothing, goes through InnerText, which escapes markup.
-            If mvarIsEmpty = True Then 'code (modEMRProject 0020)
-                mvarXMLElement.InnerXml = Value 'code (modEMRProject 0020)
+            If mvarIsEmpty = True Then
+                mvarXMLElement.InnerXml = Value
             Else
-                mvarXMLElement.InnerText = Value 'Modified code (modEMRProject 0019)
-            End If 'code (modEMRProject 0020)
+                mvarXMLElement.InnerText = Value
+            End If
         End Set
     End Property
 
