@@ -17,7 +17,7 @@ Module modxResponseEMR0011VBn40
     ''' restores, written as prefix:localname with its namespace URI in NS. Entries are processed in
     ''' this order.
     ''' </summary>
-    Private Const strTestCodeAny As String = "<XPaths><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Procedures</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Diagnoses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:ProceduresToDiagnoses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:DocumentTypes</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Template</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Templates</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Content</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Clauses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Patient</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Patients</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Groups</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Documents</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Users</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:UsersRoles</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Report</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:AddressDetails</XPath></XPaths>"
+    Private Const strAnyXPaths As String = "<XPaths><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Procedures</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Diagnoses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:ProceduresToDiagnoses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:DocumentTypes</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Template</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Templates</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Content</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Clauses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Patient</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Patients</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Groups</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Documents</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Users</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:UsersRoles</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Report</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:AddressDetails</XPath></XPaths>"
     Private Const strMinimalNamespaces As String = ""
     ''' <summary>
     ''' Rebuilds every element from its local name and namespace URI, so prefixes disappear but each
@@ -894,7 +894,7 @@ Module modxResponseEMR0011VBn40
         Dim xmlNodeEncrypeNodeNew As Xml.XmlNode
         Dim bytString As String
 
-        tempXmlDOM.LoadXml(strTestCodeAny)
+        tempXmlDOM.LoadXml(strAnyXPaths)
 
         If InStr(1, xmlDOM.DocumentElement.Name, ":", vbBinaryCompare) = 0 Then
             If tempXmlDOM IsNot Nothing And tempXmlDOM.InnerXml <> "" Then
@@ -956,7 +956,7 @@ Module modxResponseEMR0011VBn40
         Dim xmlNodeDecrypeNodeNew As Xml.XmlNode
         Dim bytString As Byte()
 
-        tempXmlDOM.LoadXml(strTestCodeAny)
+        tempXmlDOM.LoadXml(strAnyXPaths)
 
         If tempXmlDOM IsNot Nothing And tempXmlDOM.InnerXml <> "" Then
 
