@@ -168,10 +168,9 @@ Public Class xEMRAddDocumentType
     Private Sub LoadNodes()
 
         mvarXMLElement = mvarXMLDOM.DocumentElement
-        Dim oNodeRoot As XmlElement = mvarXMLElement
         Dim oNode As XmlNode
         Dim oAllNodes As XmlNodeList
-        With oNodeRoot
+        With mvarXMLElement
             ' The EMR prefix has to resolve through NSManager; without a mapping for it the query
             ' throws and LoadXMLNode returns False.
             oNode = .SelectSingleNode("EMR:Instance", NSManager)
@@ -210,7 +209,6 @@ Public Class xEMRAddDocumentType
                 oNode = Nothing
             End If
         End With
-        oNodeRoot = Nothing
         oAllNodes = Nothing
         oNode = Nothing
     End Sub

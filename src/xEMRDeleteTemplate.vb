@@ -208,9 +208,8 @@ Private mvarClsNamespace As String
 
         Dim xNode As System.Xml.XmlNode
         Dim xChildNodes As System.Xml.XmlNodeList
-        Dim x As System.Xml.XmlElement = mvarXMLElement
 
-        xNode = x.SelectSingleNode("EMR:Instance", NSManager)
+        xNode = mvarXMLElement.SelectSingleNode("EMR:Instance", NSManager)
         If Not xNode Is Nothing Then
             ' Existing wrappers are reused. A child missing from the loaded XML leaves any earlier
             ' wrapper in place, and that wrapper is still written by GenerateXML.
@@ -221,7 +220,7 @@ Private mvarClsNamespace As String
             xNode = Nothing
         End If
 
-        xNode = x.SelectSingleNode("EMR:RunMode", NSManager)
+        xNode = mvarXMLElement.SelectSingleNode("EMR:RunMode", NSManager)
         If Not xNode Is Nothing Then
             If mvareRunMode Is Nothing Then
                 mvareRunMode = New xEMRRunMode
@@ -230,7 +229,7 @@ Private mvarClsNamespace As String
             xNode = Nothing
         End If
 
-        xNode = x.SelectSingleNode("EMR:ErrorStatus", NSManager)
+        xNode = mvarXMLElement.SelectSingleNode("EMR:ErrorStatus", NSManager)
         If Not xNode Is Nothing Then
             If mvareErrorStatus Is Nothing Then
                 mvareErrorStatus = New xEMRErrorStatus
@@ -239,7 +238,7 @@ Private mvarClsNamespace As String
             xNode = Nothing
         End If
 
-        xNode = x.SelectSingleNode("EMR:ErrorMessage", NSManager)
+        xNode = mvarXMLElement.SelectSingleNode("EMR:ErrorMessage", NSManager)
         If Not xNode Is Nothing Then
             If mvareErrorMessage Is Nothing Then
                 mvareErrorMessage = New xEMRErrorMessage
@@ -248,7 +247,6 @@ Private mvarClsNamespace As String
             xNode = Nothing
         End If
 
-        x = Nothing
         xChildNodes = Nothing
         xNode = Nothing
 

@@ -181,10 +181,9 @@ Public Class xEMRUpdateDocumentType
     Private Sub LoadNodes()
 
         mvarXMLElement = mvarXMLDOM.DocumentElement
-        Dim oNodeRoot As XmlElement = mvarXMLElement
         Dim oNode As XmlNode
         Dim oAllNodes As XmlNodeList
-        With oNodeRoot
+        With mvarXMLElement
             ' Each EMR-prefixed query depends on NSManager mapping that prefix; if it does not,
             ' the query throws and LoadXMLNode returns False.
             oNode = .SelectSingleNode("EMR:DocumentTypeNew", NSManager)
@@ -232,7 +231,6 @@ Public Class xEMRUpdateDocumentType
                 oNode = Nothing
             End If
         End With
-        oNodeRoot = Nothing
         oAllNodes = Nothing
         oNode = Nothing
     End Sub
