@@ -40,11 +40,11 @@ Module modLM_SendXML
                 Dim strMessage As String
                 strMessage = xmlDOM.InnerXml
                 ' Encode the parameters as form data:
-                Dim encoding As New System.Text.ASCIIEncoding
-                ' ASCII encoding turns any non-ASCII character in the XML into '?'.
+                ' UTF-8 keeps every character of the XML; the length is that of the bytes.
+                Dim encoding As New System.Text.UTF8Encoding
                 Dim formData As Byte() = encoding.GetBytes(strMessage)
                 theRequest.ContentType = "text/xml"
-                theRequest.ContentLength = strMessage.Length
+                theRequest.ContentLength = formData.Length
                 ' Write the form values into the request message:
                 Dim newStream As Stream = theRequest.GetRequestStream()
                 newStream.Write(formData, 0, formData.Length)

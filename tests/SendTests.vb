@@ -54,20 +54,26 @@ Public Class SendTests
         Dim objListener As New HttpListener
         objListener.Prefixes.Add(strUrl)
         objListener.Start()
+        Dim strBody As String = Nothing
         Dim objAnswer As New Threading.Thread(
             Sub()
                 Dim objContext As HttpListenerContext = objListener.GetContext()
+                strBody = New StreamReader(objContext.Request.InputStream, Text.Encoding.UTF8).ReadToEnd()
                 objContext.Response.StatusCode = 500
                 objContext.Response.Close()
             End Sub)
         objAnswer.Start()
         Try
-            Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() Response().SendXML(strUrl))
+            Dim objResponse As xResponseEMR = Response()
+            objResponse.eGetPatient.eInstance.vString = "Müller Жук"
+            Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() objResponse.SendXML(strUrl))
             Assert.Equal("Some error occurred at the web server", ex.Message)
         Finally
             objAnswer.Join(10000)
             objListener.Close()
         End Try
+        ' The body is the XML in UTF-8, with every character kept.
+        Assert.Contains("<EMR:Instance>Müller Жук</EMR:Instance>", strBody)
     End Sub
 
 End Class
