@@ -526,6 +526,7 @@ Module modxResponseEMR0011VBn40
         Dim valueOf As System.Xml.XmlElement
         Dim test As String
         Dim prefix As String
+        Dim bNoNamespace As Boolean
 
         tempXslt = New System.Xml.XmlDocument
         tempNSDOM = New System.Xml.XmlDocument
@@ -541,6 +542,9 @@ Module modxResponseEMR0011VBn40
         choose.RemoveChild(choose.SelectSingleNode("//*[local-name()='when']"))
 
         For Each nodeNSHolder In tempNSDOM.SelectNodes("//Namespace")
+            ' Elements in no namespace inside a namespaced document (embedded XML) keep their bare
+            ' names, and no prefix is declared for them.
+            bNoNamespace = nodeNSHolder.GetAttribute("URI").Length = 0 And xmlDOM.DocumentElement.NamespaceURI.Length > 0
             If nodeNSHolder.GetAttribute("Prefix").Length = 0 Then
                 prefix = xmlDOM.DocumentElement.BaseURI
             Else
@@ -548,14 +552,14 @@ Module modxResponseEMR0011VBn40
             End If
             ' Declaring the prefix on the stylesheet root lets the generated prefix:name element
             ' names resolve to this URI.
-            docElemRoot.SetAttribute("xmlns:" & prefix, nodeNSHolder.GetAttribute("URI"))
+            If Not bNoNamespace Then docElemRoot.SetAttribute("xmlns:" & prefix, nodeNSHolder.GetAttribute("URI"))
 
             [when] = tempXslt.CreateElement("xsl", "when", "http://www.w3.org/1999/XSL/Transform")
             test = "namespace-uri()='" & nodeNSHolder.GetAttribute("URI") & "'"
             [when].SetAttribute("test", test)
 
             valueOf = tempXslt.CreateElement("xsl", "value-of", "http://www.w3.org/1999/XSL/Transform")
-            valueOf.SetAttribute("select", "concat('" & nodeNSHolder.GetAttribute("Prefix") & ":',name(.))")
+            valueOf.SetAttribute("select", If(bNoNamespace, "name(.)", "concat('" & nodeNSHolder.GetAttribute("Prefix") & ":',name(.))"))
 
             [when].AppendChild(valueOf)
 
@@ -908,10 +912,9 @@ Module modxResponseEMR0011VBn40
                         If xmlNodeEncrypeNodeNew.NamespaceURI = xmlNodeEncryptNode.Attributes.GetNamedItem("NS").InnerText And xmlNodeEncrypeNodeNew.HasChildNodes Then
                             If xmlNodeEncrypeNodeNew.FirstChild.NodeType <> Xml.XmlNodeType.Text Then
                                 ' Element content is encoded as the whole inner markup, converted
-                                ' with the machine's ANSI code page (Encoding.Default) and then
-                                ' base64. GetDecryptedDOM uses the same code page, so both sides
-                                ' must share one, and characters outside it are not kept.
-                                bytString = System.Convert.ToBase64String(Encoding.Default.GetBytes(xmlNodeEncrypeNodeNew.InnerXml))
+                                ' to UTF-8 and then base64. GetDecryptedDOM decodes the same UTF-8,
+                                ' so every character is kept.
+                                bytString = System.Convert.ToBase64String(Encoding.UTF8.GetBytes(xmlNodeEncrypeNodeNew.InnerXml))
                             Else
                                 bytString = "Mixed:" & xmlNodeEncrypeNodeNew.InnerXml
                             End If
@@ -929,7 +932,7 @@ Module modxResponseEMR0011VBn40
                         ' qualified name is compared here, not the namespace URI.
                         If xmlNodeEncrypeNodeNew.Name = xmlNodeEncryptNode.InnerText And xmlNodeEncrypeNodeNew.HasChildNodes Then
                             If xmlNodeEncrypeNodeNew.FirstChild.NodeType <> Xml.XmlNodeType.Text Then
-                                bytString = System.Convert.ToBase64String(Encoding.Default.GetBytes(xmlNodeEncrypeNodeNew.InnerXml))
+                                bytString = System.Convert.ToBase64String(Encoding.UTF8.GetBytes(xmlNodeEncrypeNodeNew.InnerXml))
                             Else
                                 bytString = "Mixed:" & xmlNodeEncrypeNodeNew.InnerXml
                             End If
@@ -982,7 +985,7 @@ Module modxResponseEMR0011VBn40
                                 ' The decoded bytes are parsed as a whole document, so only inner
                                 ' markup with a single top element can be restored. Anything else
                                 ' raises the XmlException wrapped below.
-                                tempXmlDOM1.LoadXml(Encoding.Default.GetString(bytString))
+                                tempXmlDOM1.LoadXml(Encoding.UTF8.GetString(bytString))
 
                                 ' Nodes from tempXmlDOM1 belong to another document and must be
                                 ' imported before they can be appended here.

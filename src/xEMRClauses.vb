@@ -214,9 +214,9 @@ Public Class xEMRClauses
         Get
             Call InitElement()
             Dim objXML As XmlDocument = New XmlDocument
-            ' Decodes with the same Encoding.Default used by the setter. Empty or non-base64 text
+            ' Decodes with the same UTF-8 used by the setter. Empty or non-base64 text
             ' throws before parsing. The returned clone is owned by the temporary document.
-            objXML.LoadXml(System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+            objXML.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
             Dim obj As XmlNode = objXML.DocumentElement.CloneNode(True)
             AnyXMLNode = obj
         End Get
@@ -226,7 +226,7 @@ Public Class xEMRClauses
                 If (TypeOf value Is XmlNode Or TypeOf value Is XmlElement) Then
                     ' Setting InnerText drops any existing children and leaves a single text node
                     ' with the encoded markup.
-                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value.OuterXml))
+                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                     Throw New System.Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -241,7 +241,7 @@ Public Class xEMRClauses
             Call InitElement()
             ' A "Mixed:" prefix marks content that is not base64, so Nothing is returned.
             If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-                AnyXMLString = System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+                AnyXMLString = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 AnyXMLString = Nothing
             End If
@@ -257,7 +257,7 @@ Public Class xEMRClauses
                     ' encoded and stored.
                     objXML.LoadXml(value)
                     If Not objXML.InnerXml = "" Then
-                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value))
+                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value))
                     Else
                         Throw New System.Exception("XmlString is not WelFormed")
                     End If

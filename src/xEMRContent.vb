@@ -214,10 +214,10 @@ Public Class xEMRContent
         Get
             Call InitElement()
             Dim objXML As XmlDocument = New XmlDocument
-            ' Reverses the setter: the base64 text is decoded with Encoding.Default, then parsed.
+            ' Reverses the setter: the base64 text is decoded with UTF-8, then parsed.
             ' Empty or non-base64 content throws here. The clone still belongs to the temporary
             ' document.
-            objXML.LoadXml(System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+            objXML.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
             Dim obj As XmlNode = objXML.DocumentElement.CloneNode(True)
             AnyXMLNode = obj
         End Get
@@ -226,8 +226,8 @@ Public Class xEMRContent
             If Not (value Is Nothing) Then
                 If (TypeOf value Is XmlNode Or TypeOf value Is XmlElement) Then
                     ' Replaces all content with one text node. The setter and getter must use the
-                    ' same encoding, here Encoding.Default.
-                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value.OuterXml))
+                    ' same encoding, here UTF-8.
+                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                     Throw New System.Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -243,7 +243,7 @@ Public Class xEMRContent
             ' Content starting with "Mixed:" is not base64, so it returns Nothing instead of
             ' failing to decode.
             If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-                AnyXMLString = System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+                AnyXMLString = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 AnyXMLString = Nothing
             End If
@@ -259,7 +259,7 @@ Public Class xEMRContent
                     ' stored, not a reformatted copy.
                     objXML.LoadXml(value)
                     If Not objXML.InnerXml = "" Then
-                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value))
+                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value))
                     Else
                         Throw New System.Exception("XmlString is not WelFormed")
                     End If

@@ -833,11 +833,9 @@ Public Class xEMRProcedures
         Get
             InitElement()
             Dim objXMLDOM As New System.Xml.XmlDocument
-            ' Encoding.Default is the machine's ANSI code page. Characters outside it do not
-            ' survive the round trip, and text written on a machine with another code page can
-            ' decode differently. Text that is not Base64, or that decodes to a malformed
-            ' document, makes this throw.
-            objXMLDOM.LoadXml(System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
+            ' The bytes are UTF-8, as the setters write them. Text that is not Base64, or that
+            ' decodes to a malformed document, makes this throw.
+            objXMLDOM.LoadXml(System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
             Dim objXMLNode1 As System.Xml.XmlNode
             ' The result is a copy owned by a temporary document. Changing it does not update the
             ' stored text, so assign it back to save changes.
@@ -850,7 +848,7 @@ Public Class xEMRProcedures
                 If TypeOf value Is System.Xml.XmlNode Or TypeOf value Is System.Xml.XmlElement Then
                     ' The whole element content is replaced. For example, a node whose OuterXml is
                     ' "<a/>" is stored as "PGEvPg==".
-                    mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value.OuterXml))
+                    mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                     Throw New Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -872,7 +870,7 @@ Public Class xEMRProcedures
             ' throw.
             If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
                 ' The decoded string is returned as stored, without being parsed.
-                AnyXMLString = System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
+                AnyXMLString = System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 AnyXMLString = Nothing
             End If
@@ -887,7 +885,7 @@ Public Class xEMRProcedures
                     ' string, not a reformatted one, is what gets stored.
                     objTestDOM1.LoadXml(value)
                     If Not objTestDOM1.InnerXml = "" Then
-                        mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value))
+                        mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value))
                     Else
                         Throw New Exception("XmlString is not WelFormed")
                     End If

@@ -195,9 +195,9 @@ Public Class xEMRDiagnoses
 			InitElement()
 			Dim lXMLDOM As XmlDocument
 			lXMLDOM = New XmlDocument
-			' The text must be Base64 of bytes in Encoding.Default, the system code page. Empty or
+			' The text must be Base64 of UTF-8 bytes. Empty or
 			' non-Base64 text throws.
-			lXMLDOM.LoadXml(System.Text.Encoding.Default.GetString(Convert.FromBase64String((mvarXMLElement.InnerText))))
+			lXMLDOM.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String((mvarXMLElement.InnerText))))
 			' A clone is returned, so edits to it do not change the stored text.
 			AnyXMLNode = lXMLDOM.DocumentElement.CloneNode(True)
 			
@@ -207,9 +207,8 @@ Public Class xEMRDiagnoses
 			
 			If Not (Value Is Nothing) Then
 				If TypeOf Value Is XmlNode Or TypeOf Value Is XmlElement Then
-					' "<a/>" is stored as "PGEvPg==". Characters outside the system code page do
-					' not survive the round trip.
-					mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value.OuterXml))
+					' "<a/>" is stored as "PGEvPg==".
+					mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value.OuterXml))
 				Else
 					Throw New System.Exception("Object value is not type of either XmlNode or XmlElement")
 				End If
@@ -224,7 +223,7 @@ Public Class xEMRDiagnoses
 			InitElement()
 			' Text starting with "Mixed:" is not decoded and yields Nothing.
 			If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-				AnyXMLString = System.Text.Encoding.Default.GetString(Convert.FromBase64String((mvarXMLElement.InnerText)))
+				AnyXMLString = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String((mvarXMLElement.InnerText)))
 			Else
 				AnyXMLString = Nothing
 			End If
@@ -242,7 +241,7 @@ Public Class xEMRDiagnoses
 					' a reformatted copy, is what gets encoded.
 					lXMLDOM.LoadXml(Value)
 					If lXMLDOM.InnerXml <> "" Then
-						mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+						mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
 					Else
 						Throw New System.Exception("XmlString is not WelFormed")
 					End If

@@ -254,10 +254,10 @@ Public Class xEMRDocuments
 		Get
 			InitElement()
 			Dim xmlTempDOM As New System.Xml.XmlDocument
-			' The stored text is base64 of bytes in Encoding.Default, the same encoding the setter
+			' The stored text is base64 of UTF-8 bytes, the same encoding the setter
 			' uses, so both sides must change together. An element with no text decodes to an
 			' empty string, and LoadXml then throws an XmlException.
-			xmlTempDOM.LoadXml(System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+			xmlTempDOM.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
 			Dim tempNode As System.Xml.XmlNode
 			' The clone still belongs to the temporary document, so a caller must ImportNode it
 			' before appending it to another document.
@@ -270,7 +270,7 @@ Public Class xEMRDocuments
 				If ((TypeOf Value Is System.Xml.XmlNode) Or (TypeOf Value Is System.Xml.XmlElement)) Then
 					' The whole node, tag included, is stored as text. For example, <a/> becomes
 					' the bytes 3C 61 2F 3E and is stored as "PGEvPg==".
-					mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value.OuterXml))
+					mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value.OuterXml))
 
 				Else
 					Throw New Exception("Object value is not type of either XmlNode or XmlElement")
@@ -288,7 +288,7 @@ Public Class xEMRDocuments
 			InitElement()
 			' Text that starts with "Mixed:" is not decoded and yields Nothing.
 			If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-				AnyXMLString = System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+				AnyXMLString = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
 
 			Else
 				AnyXMLString = Nothing
@@ -305,7 +305,7 @@ Public Class xEMRDocuments
 					' encoded, not the parsed DOM, so its formatting is kept exactly.
 					xmlTempDOM.LoadXml(Value)
 					If xmlTempDOM.InnerXml <> "" Then
-						mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+						mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
 					Else
 						Throw New Exception("XmlString is not WelFormed")
 					End If

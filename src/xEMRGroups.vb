@@ -192,9 +192,9 @@ Public Class xEMRGroups
         Get
             Call InitElement()
             Dim AnyXmlNodeDoc As Xml.XmlDocument = New Xml.XmlDocument
-            ' The text is decoded with Encoding.Default and then parsed. Text that is not base64
+            ' The text is decoded with UTF-8 and then parsed. Text that is not base64
             ' or not XML throws, and an empty element makes LoadXml throw XmlException.
-            AnyXmlNodeDoc.LoadXml(System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+            AnyXmlNodeDoc.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
             ' The clone still belongs to the temporary document, so import it before appending it
             ' to another document.
             Dim objAnyXMLNode As Xml.XmlNode = AnyXmlNodeDoc.DocumentElement.CloneNode(True)
@@ -204,11 +204,10 @@ Public Class xEMRGroups
             Call InitElement()
             If Not (Value Is Nothing) Then
                 If TypeOf Value Is Xml.XmlNode Or TypeOf Value Is Xml.XmlElement Then
-                    ' Stores OuterXml as base64 of Encoding.Default bytes, for example <a/>
-                    ' becomes PGEvPg==. Every reader must decode with the same encoding, and
-                    ' characters the system code page cannot map do not survive the round trip.
+                    ' Stores OuterXml as base64 of UTF-8 bytes, for example <a/>
+                    ' becomes PGEvPg==. Every reader must decode with the same encoding.
                     ' Existing child elements are replaced.
-                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value.OuterXml))
+                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value.OuterXml))
                 Else
                     Throw New Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -266,7 +265,7 @@ Public Class xEMRGroups
             ' Text starting with "Mixed:" is not decoded and reads as Nothing. Empty text decodes
             ' to an empty string.
             If mvarXMLElement.InnerText.StartsWith("Mixed:") = False Then
-                Return System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+                Return System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 Return Nothing
             End If
@@ -284,7 +283,7 @@ Public Class xEMRGroups
                     ' string, not the reparsed one, is encoded, so its formatting is kept.
                     AnyXmlNodeDoc.LoadXml(Value)
                     If AnyXmlNodeDoc.InnerXml <> "" Then
-                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
                     Else
                         Throw New Exception("XmlString is not WelFormed")
                     End If

@@ -570,10 +570,9 @@ call InitElement()
 Dim oAnyDOM as System.Xml.XmlDocument
 Dim oImportedNode as System.Xml.XmlNode
 oAnyDOM = New System.Xml.XmlDocument
-' The text holds Base64 of the XML bytes in Encoding.Default, the machine's ANSI code page, so
-' writer and reader must share that code page or non-ASCII characters change. Empty or non-XML
+' The text holds Base64 of the XML's UTF-8 bytes, as the setters write it. Empty or non-XML
 ' content makes LoadXml throw.
-oAnyDOM.LoadXml(System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
+oAnyDOM.LoadXml(System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
 ' A deep clone of the root of a throwaway document is returned, so edits to it never reach the
 ' stored text; assign it back to keep them.
 oImportedNode = oAnyDOM.DocumentElement.CloneNode(True)
@@ -587,7 +586,7 @@ If Not (value Is Nothing) Then
 If TypeOf value Is System.Xml.XmlNode Or TypeOf value Is System.Xml.XmlElement Then
 ' OuterXml keeps the node's own tag. A 4-byte "<a/>" becomes 8 Base64 characters, since every 3
 ' bytes, rounded up, become 4 characters.
-mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value.OuterXml))
+mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value.OuterXml))
 Else
 Throw New Exception("Object value is not type of either XmlNode or XmlElement")
 End If
@@ -601,7 +600,7 @@ Get
 call InitElement()
 ' Content starting with "Mixed:" is not decoded and yields Nothing.
 If Not (mvarXMLElement.InnerText.StartsWith("Mixed:")) Then
-AnyXMLString = System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
+AnyXMLString = System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
 Exit Property
 Else
 AnyXMLString = Nothing
@@ -617,7 +616,7 @@ If Value IsNot Nothing AndAlso Value.Trim.Length > 0 Then
 ' what gets encoded.
 oXmlDoc.LoadXml(Value)
 If Not (oXmlDoc.InnerXml = "") Then
-mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
 Else
 Throw New Exception("XmlString is not WelFormed")
 End If

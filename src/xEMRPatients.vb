@@ -257,11 +257,10 @@ End Sub
 				Dim xdoc As XmlDocument
 				Dim AnyNode As XmlNode
 				xdoc = New XmlDocument
-				' Decodes with Encoding.Default, the machine's ANSI code page, as the setter does,
-				' so text written under another code page may not round-trip. Empty InnerText
+				' Decodes with UTF-8, as the setter does. Empty InnerText
 				' makes LoadXml throw XmlException, and text that is not base64 throws
 				' FormatException. Example: "<a/>" is stored as "PGEvPg==".
-				xdoc.LoadXml(System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
+				xdoc.LoadXml(System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
 				' The clone still belongs to the temporary document, so a caller must ImportNode
 				' it before inserting it into another document.
 				AnyNode = xdoc.DocumentElement.CloneNode(True)
@@ -275,7 +274,7 @@ End Sub
 					' The whole outer XML becomes one base64 text node. GenerateXML removes only
 					' child elements, so this text survives reads of xmlNode, and it replaces any
 					' earlier content of the element.
-					mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value.OuterXml))
+					mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value.OuterXml))
 				  Else
 					Throw (New Exception("Object value is not type of either XmlNode or XmlElement"))
 				  End If
@@ -292,7 +291,7 @@ End Sub
 				' Text starting with "Mixed:" comes back as Nothing instead of being decoded. Any
 				' other text must be valid base64, and empty text yields "".
 				If (mvarXMLElement.InnerText.StartsWith("Mixed:") = False) Then
-					AnyXMLString = System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
+					AnyXMLString = System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
 				Else
 					Return nothing
 				End If
@@ -308,7 +307,7 @@ End Sub
 						' original string, not the parsed form, is what gets encoded.
 						xmlDoc.LoadXml(Value)
                         If xmlDoc.InnerXml <> "" Then
-                            mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+                            mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
                         Else
                             Throw (New Exception("XmlString is not WelFormed"))
                         End If

@@ -197,9 +197,9 @@ Public Class xEMRProceduresToDiagnoses
 			InitElement()
 			Dim lXMLDOM As XmlDocument
 			lXMLDOM = New XmlDocument
-			' Decodes Base64 into Encoding.Default bytes and parses them. Empty text or text that
+			' Decodes Base64 into UTF-8 bytes and parses them. Empty text or text that
 			' is not Base64 throws.
-			lXMLDOM.LoadXml(System.Text.Encoding.Default.GetString(Convert.FromBase64String((mvarXMLElement.InnerText))))
+			lXMLDOM.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String((mvarXMLElement.InnerText))))
 			' Returns a deep clone, so changing the result leaves the stored payload unchanged.
 			AnyXMLNode = lXMLDOM.DocumentElement.CloneNode(True)
 			
@@ -209,9 +209,8 @@ Public Class xEMRProceduresToDiagnoses
 			
 			If Not (Value Is Nothing) Then
 				If TypeOf Value Is XmlNode Or TypeOf Value Is XmlElement Then
-					' For example "<a/>" becomes "PGEvPg==". Text outside the system code page is
-					' not preserved.
-					mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value.OuterXml))
+					' For example "<a/>" becomes "PGEvPg==".
+					mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value.OuterXml))
 				Else
 					Throw New System.Exception("Object value is not type of either XmlNode or XmlElement")
 				End If
@@ -226,7 +225,7 @@ Public Class xEMRProceduresToDiagnoses
 			InitElement()
 			' Content marked with the "Mixed:" prefix is not decoded, and Nothing is returned.
 			If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-				AnyXMLString = System.Text.Encoding.Default.GetString(Convert.FromBase64String((mvarXMLElement.InnerText)))
+				AnyXMLString = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String((mvarXMLElement.InnerText)))
 			Else
 				AnyXMLString = Nothing
 			End If
@@ -243,7 +242,7 @@ Public Class xEMRProceduresToDiagnoses
 					' The parse only validates. The caller's exact string is what gets encoded.
 					lXMLDOM.LoadXml(Value)
 					If lXMLDOM.InnerXml <> "" Then
-						mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+						mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
 					Else
 						Throw New System.Exception("XmlString is not WelFormed")
 					End If

@@ -882,9 +882,9 @@ Public Class xEMRDocumentTypes
             objDOM = New XmlDocument
             ' The inner text must be Base64 written by the setter below.
             ' Convert.FromBase64String throws FormatException on any other text, and LoadXml
-            ' throws if the decoded text is not one well-formed document. Encoding.Default is
-            ' the machine's code page, so the writer and the reader need the same code page.
-            objDOM.LoadXml(Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+            ' throws if the decoded text is not one well-formed document. Both sides use
+            ' UTF-8.
+            objDOM.LoadXml(Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
             Dim objTempNode As XmlNode
             ' The clone has no parent, but it still belongs to the temporary document. A
             ' caller must ImportNode it before appending it to another document.
@@ -899,7 +899,7 @@ Public Class xEMRDocumentTypes
                     ' The whole markup is stored as one Base64 text child, so it never shows
                     ' up as child elements and GenerateXML leaves it in place. Example: "<a/>"
                     ' gives the bytes 3C 61 2F 3E and the stored text "PGEvPg==".
-                    mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.Default.GetBytes(value.OuterXml))
+                    mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                     Throw New Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -919,7 +919,7 @@ Public Class xEMRDocumentTypes
             ' Text that starts with "Mixed:" yields Nothing and is not decoded. Any other text
             ' must be valid Base64.
             If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-                AnyXMLString = Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+                AnyXMLString = Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 AnyXMLString = Nothing
             End If
@@ -937,7 +937,7 @@ Public Class xEMRDocumentTypes
                     ' is encoded as given, not the parsed form.
                     objDOM.LoadXml(value)
                     If Not (objDOM.InnerXml = "") Then
-                        mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.Default.GetBytes(value))
+                        mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.UTF8.GetBytes(value))
                     Else
                         Throw New Exception("XmlString is not WelFormed")
                     End If

@@ -328,9 +328,9 @@ Public Class xEMRReport
 
             Dim xmlDoc As New XmlDocument
 
-            ' Decodes the Base64 bytes with Encoding.Default and parses them. Empty text makes
+            ' Decodes the Base64 bytes with UTF-8 and parses them. Empty text makes
             ' LoadXml throw, and non-Base64 text throws FormatException.
-            xmlDoc.LoadXml(System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
+            xmlDoc.LoadXml(System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
 
             ' This is a deep copy, so changes to it are not written back to the element.
             Dim mvarXMLNode As XmlNode = xmlDoc.DocumentElement.CloneNode(True)
@@ -347,7 +347,7 @@ Public Class xEMRReport
                 If (TypeOf value Is XmlNode) Or (TypeOf value Is XmlElement) Then
                     ' For example "<a/>" is stored as "PGEvPg==". Setting InnerText replaces all
                     ' children with this one text node.
-                    mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value.OuterXml))
+                    mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                     Throw New System.Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -368,7 +368,7 @@ Public Class xEMRReport
 
             ' Text starting "Mixed:" yields Nothing; empty text yields an empty string.
             If (mvarXMLElement.InnerText.StartsWith("Mixed:") = False) Then
-                Return System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
+                Return System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 Return Nothing
             End If
@@ -387,7 +387,7 @@ Public Class xEMRReport
                     ' Only well-formedness is checked; the original string is what gets encoded.
                     xmlDoc.LoadXml(Value)
                     If (xmlDoc.InnerXml <> "") Then
-                        mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+                        mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
                     Else
                         Throw New System.Exception("XmlString is not WelFormed")
                     End If

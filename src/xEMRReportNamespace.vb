@@ -801,10 +801,10 @@ Public Class xEMRAddressDetails
             Call InitElement()
             Dim objSimpleXML As Xml.XmlDocument
             objSimpleXML = New Xml.XmlDocument
-            ' The element text must be Base64 of XML bytes in the Encoding.Default code page, as
+            ' The element text must be Base64 of the XML's UTF-8 bytes, as
             ' the setters below write it. Text that is not Base64 raises FormatException. Empty
             ' text decodes to an empty string, which LoadXml rejects with XmlException.
-            objSimpleXML.LoadXml(System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+            objSimpleXML.LoadXml(System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
             Dim objNode As Xml.XmlNode
             ' CloneNode keeps objSimpleXML as the owner document, so a caller must ImportNode the
             ' result before appending it into another document. Edits to the returned node do not
@@ -818,11 +818,11 @@ Public Class xEMRAddressDetails
             If value IsNot Nothing Then
                 If TypeOf value Is System.Xml.XmlNode Or TypeOf value Is System.Xml.XmlElement Then
                     ' Stores the whole OuterXml, including the node's own tag, as Base64 of its
-                    ' Encoding.Default bytes. For example, OuterXml "<a/>" becomes the text
+                    ' UTF-8 bytes. For example, OuterXml "<a/>" becomes the text
                     ' "PGEvPg==". Earlier content of the element is replaced. AnyXMLNode and
                     ' AnyXMLString decode this same form, so the encoding must stay the same on
                     ' both sides.
-                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value.OuterXml))
+                    mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                 Throw New Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -844,7 +844,7 @@ Public Class xEMRAddressDetails
             If Not (mvarXMLElement.InnerText.StartsWith("Mixed:")) Then
                 ' Empty element text decodes to an empty string here, while AnyXMLNode raises an
                 ' exception for the same state.
-                AnyXMLString = System.Text.Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+                AnyXMLString = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 AnyXMLString = Nothing
             End If
@@ -862,7 +862,7 @@ Public Class xEMRAddressDetails
                     ' kept exactly as given.
                     objXMLDOM.LoadXml(value)
                     If objXMLDOM.InnerXml <> "" Then
-                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value))
+                        mvarXMLElement.InnerText = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value))
                     Else
                         Throw New Exception("XmlString is not WelFormed")
                     End If

@@ -227,9 +227,8 @@ Private Sub GenerateXML()
 			InitElement()
 			Dim objRetXMLDOM As xmlDocument
 			objRetXMLDOM = new xmlDocument
-			' Decoding uses Encoding.Default, as both setters do. Content written under one code
-			' page must be read under that same code page.
-			objRetXMLDOM.LoadXml( System.Text.Encoding.Default.GetString( Convert.FromBase64String(mvarXMLElement.InnerText)))
+			' Decoding uses UTF-8, as both setters do.
+			objRetXMLDOM.LoadXml( System.Text.Encoding.UTF8.GetString( Convert.FromBase64String(mvarXMLElement.InnerText)))
 			Dim objRetNode As XMLNode
 			objRetNode = objRetXMLDOM.documentElement.CloneNode(true)
 			Return objRetNode
@@ -242,7 +241,7 @@ Private Sub GenerateXML()
 				If TypeOf value is XMLNode Or TypeOf value is XMLElement Then
 					' Stores the full OuterXml, including the node's own tag, so the getter
 					' returns that node as the root.
-					mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes( value.OuterXml))		
+					mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes( value.OuterXml))		
 				Else
 					Throw new Exception("Object value is not type of either XmlNode or XmlElement")
 				End If
@@ -258,7 +257,7 @@ Private Sub GenerateXML()
 			InitElement()
 			' Text starting with "Mixed:" is not decoded and yields Nothing.
 			If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-				Return System.Text.Encoding.Default.GetString( Convert.FromBase64String(mvarXMLElement.InnerText))
+				Return System.Text.Encoding.UTF8.GetString( Convert.FromBase64String(mvarXMLElement.InnerText))
 			Else
 	      	Return vbNullString
 	    End If
@@ -275,7 +274,7 @@ Private Sub GenerateXML()
 					' form, is what gets stored.
 					sTmp.LoadXml(Value)
 					If Not sTmp.InnerXml = vbNullString Then
-						mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))	
+						mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))	
 					Else
 						Throw New Exception("XmlString is not WelFormed")
 					End If

@@ -227,8 +227,7 @@ Public Class xEMRTemplates
     End Property
 
     ''' <summary>
-    ''' The text is decoded from Base64 with Encoding.Default, the system ANSI code page. The setter
-    ''' must use the same encoding, and characters outside that code page do not round-trip.
+    ''' The text is decoded from Base64 with UTF-8. The setter must use the same encoding.
     ''' </summary>
     Public Property AnyXMLNode() As XmlNode
         Get
@@ -236,7 +235,7 @@ Public Class xEMRTemplates
             Dim xDoc As New XmlDocument()
             ' Text that is not valid Base64 throws FormatException. Decoded bytes that are not
             ' well-formed XML throw XmlException.
-            xDoc.LoadXml(Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+            xDoc.LoadXml(Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
             ' Returns a deep clone of the parsed root, not a node of this wrapper's document.
             Dim xNode As XmlNode = xDoc.DocumentElement.CloneNode(True)
             AnyXMLNode = xNode
@@ -247,7 +246,7 @@ Public Class xEMRTemplates
                 If TypeOf value Is XmlNode Or TypeOf value Is XmlElement Then
                     ' The whole OuterXml of the node, root included, is stored. For example, <a
                     ' x="1"/> is held as the Base64 of those characters.
-                    mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.Default.GetBytes(value.OuterXml))
+                    mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                     Throw New Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -263,7 +262,7 @@ Public Class xEMRTemplates
             ' Content beginning with "Mixed:" is not treated as Base64, so Nothing is returned
             ' instead of a decoded string.
             If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
-                AnyXMLString = Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+                AnyXMLString = Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 AnyXMLString = Nothing
             End If
@@ -278,7 +277,7 @@ Public Class xEMRTemplates
                     ' as given, not the reparsed form.
                     xDoc.LoadXml(value)
                     If xDoc.InnerXml <> "" Then
-                        mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.Default.GetBytes(value))
+                        mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.UTF8.GetBytes(value))
                     Else
                         Throw New Exception("XmlString is not WelFormed")
                     End If

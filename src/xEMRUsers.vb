@@ -201,11 +201,10 @@ Public Class xEMRUsers
 		Get
 			Call InitElement()
 			Dim oAnyXMLDOM As New XmlDocument
-			' Encoding.Default is the system ANSI code page. Text round-trips only when both sides
-			' use the same code page and it can hold every character. Non-Base64 content throws
+			' Both sides use UTF-8, so every character round-trips. Non-Base64 content throws
 			' FormatException. Empty content throws XmlException, because an empty string has no
 			' root.
-			oAnyXMLDOM.LoadXml(Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
+			oAnyXMLDOM.LoadXml(Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText)))
 			Dim oAnyXMLEle As XmlNode
 			' The clone belongs to a temporary document, so a caller must import it before
 			' appending it elsewhere.
@@ -217,7 +216,7 @@ Public Class xEMRUsers
 			' Replaces the whole content with the Base64 of the node's OuterXml. Nothing throws.
 			If value IsNot Nothing Then
 				If (TypeOf value Is XmlNode) Or (TypeOf value Is XmlElement) Then
-					mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.Default.GetBytes(value.OuterXml))
+					mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.UTF8.GetBytes(value.OuterXml))
 				Else
 					Throw New Exception("Object value is not type of either XmlNode or XmlElement")
 				End If
@@ -234,7 +233,7 @@ Public Class xEMRUsers
 			' content decodes to an empty string.
 			If Not mvarXMLElement.InnerText.StartsWith("Mixed:") Then
 				Dim sAnyXMLString As String
-				sAnyXMLString = Encoding.Default.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
+				sAnyXMLString = Encoding.UTF8.GetString(Convert.FromBase64String(mvarXMLElement.InnerText))
 				AnyXMLString = sAnyXMLString
 			Else
 				AnyXMLString = Nothing
@@ -250,7 +249,7 @@ Public Class xEMRUsers
 					If oAnyXMLDOM.InnerXml<> "" Then
 						' The original string is stored, not the reparsed DOM, so its formatting
 						' is kept. For example, "<a/>" is stored as "PGEvPg==".
-						mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.Default.GetBytes(value))
+						mvarXMLElement.InnerText = Convert.ToBase64String(Encoding.UTF8.GetBytes(value))
 					Else
 						Throw New Exception("XmlString is not WelFormed")	
 					End If

@@ -342,10 +342,10 @@ Public Class xEMRUsersRoles
 
             Dim xmlDoc As New XmlDocument
 
-            ' The text is Base64 of the fragment's bytes in Encoding.Default, so reading and
+            ' The text is Base64 of the fragment's UTF-8 bytes, so reading and
             ' writing must use the same encoding. An element with no text decodes to an empty
             ' string and LoadXml throws; text that is not Base64 throws FormatException.
-            xmlDoc.LoadXml(System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
+            xmlDoc.LoadXml(System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText)))
 
             ' The clone belongs to the temporary document; editing it does not change the stored
             ' text, so the property has to be set again.
@@ -364,7 +364,7 @@ Public Class xEMRUsersRoles
                     ' Example: the fragment "<a/>" is four bytes and is stored as "PGEvPg==".
                     ' Setting InnerText replaces every child of the element with that single text
                     ' node.
-                    mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(value.OuterXml))
+                    mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(value.OuterXml))
                 Else
                     Throw New System.Exception("Object value is not type of either XmlNode or XmlElement")
                 End If
@@ -387,7 +387,7 @@ Public Class xEMRUsersRoles
             ' Text beginning "Mixed:" is not decoded and yields Nothing. An element with no text
             ' decodes to an empty string here, whereas AnyXMLNode throws on the same state.
             If (mvarXMLElement.InnerText.StartsWith("Mixed:") = False) Then
-                Return System.Text.Encoding.Default.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
+                Return System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(mvarXMLElement.InnerText))
             Else
                 Return Nothing
             End If
@@ -408,7 +408,7 @@ Public Class xEMRUsersRoles
                     ' are kept.
                     xmlDoc.LoadXml(Value)
                     If (xmlDoc.InnerXml <> "") Then
-                        mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(Value))
+                        mvarXMLElement.InnerText = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(Value))
                     Else
                         Throw New System.Exception("XmlString is not WelFormed")
                     End If

@@ -87,6 +87,15 @@ Public Class EntryTests
             Assert.Equal(Embedded, objLoaded.eGetPatients.ePatients.AnyXMLString)
             Assert.Equal(strWritten, objLoaded.xmlNode.OuterXml)
         Next
+
+        ' Embedded XML in no namespace, with text outside ASCII, reads back unchanged too.
+        Const strPlain As String = "<Record><LastName>Müller Жук</LastName></Record>"
+        objResponse.eGetPatients.ePatients.AnyXMLString = strPlain
+        For Each enmFormat As xmlOutputFormat In [Enum].GetValues(GetType(xmlOutputFormat))
+            Dim objLoaded As New xResponseEMR
+            Assert.True(objLoaded.LoadXML(objResponse.GetXML(enmFormat)), enmFormat.ToString())
+            Assert.Equal(strPlain, objLoaded.eGetPatients.ePatients.AnyXMLString)
+        Next
     End Sub
 
     <Fact>
