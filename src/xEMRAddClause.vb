@@ -209,6 +209,8 @@ mvarClsSchemaName = "AddClause"
 				End If
 				mvareInstance.LoadXMLNode(objChild)
 				objChild = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			objChild = .SelectSingleNode("EMR:RunMode", NSManager)
 			If Not (objChild Is Nothing) Then
@@ -217,6 +219,8 @@ mvarClsSchemaName = "AddClause"
 				End If
 				mvareRunMode.LoadXMLNode(objChild)
 				objChild = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			objChild = .SelectSingleNode("EMR:ErrorStatus", NSManager)
 			If Not (objChild Is Nothing) Then
@@ -225,6 +229,8 @@ mvarClsSchemaName = "AddClause"
 				End If
 				mvareErrorStatus.LoadXMLNode(objChild)
 				objChild = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			objChild = .SelectSingleNode("EMR:ErrorMessage", NSManager)
 			If Not (objChild Is Nothing) Then
@@ -233,6 +239,8 @@ mvarClsSchemaName = "AddClause"
 				End If
 				mvareErrorMessage.LoadXMLNode(objChild)
 				objChild = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 			objChild = .SelectSingleNode("EMR:Query", NSManager)
 			If Not (objChild Is Nothing) Then
@@ -241,6 +249,8 @@ mvarClsSchemaName = "AddClause"
 				End If
 				mvareQuery.LoadXMLNode(objChild)
 				objChild = Nothing
+			Else
+				mvareQuery = Nothing
 			End If
 		End With
 		objChildren = Nothing

@@ -197,7 +197,7 @@ Public Class xEMRAddDiagnosis
 		mvarXMLElement = objElement
 		With objElement
 			' Only the first matching child of each name is read. If it is absent, the current
-			' wrapper is left as it was, so values from an earlier load or assignment carry over.
+			' wrapper is dropped, so no values from an earlier load or assignment carry over.
 			objNode = .SelectSingleNode("EMR:Instance", NSManager)
 			If objNode IsNot Nothing Then
 				' An existing wrapper is reused and reloaded, so objects already handed out by
@@ -210,6 +210,8 @@ Public Class xEMRAddDiagnosis
 				Call mvareInstance.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:RunMode", NSManager)
 			If objNode IsNot Nothing Then
@@ -219,6 +221,8 @@ Public Class xEMRAddDiagnosis
 				Call mvareRunMode.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
 			If objNode IsNot Nothing Then
@@ -228,6 +232,8 @@ Public Class xEMRAddDiagnosis
 				Call mvareErrorStatus.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
 			If objNode IsNot Nothing Then
@@ -237,6 +243,8 @@ Public Class xEMRAddDiagnosis
 				Call mvareErrorMessage.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 		End With
 		'UPGRADE_NOTE: Object objElement may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
@@ -592,8 +600,7 @@ Public Class xEMRUpdateDiagnosis
 		objElement = mvarXMLDOM.DocumentElement
 		mvarXMLElement = objElement
 		With objElement
-			' A missing DiagnosisNew leaves the current wrapper untouched, so earlier values carry
-			' over.
+			' A missing DiagnosisNew drops the current wrapper, so no earlier values carry over.
 			objNode = .SelectSingleNode("EMR:DiagnosisNew", NSManager)
 			If objNode IsNot Nothing Then
 				If mvareDiagnosisNew Is Nothing Then
@@ -603,6 +610,8 @@ Public Class xEMRUpdateDiagnosis
 				Call mvareDiagnosisNew.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareDiagnosisNew = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:Instance", NSManager)
 			If objNode IsNot Nothing Then
@@ -612,6 +621,8 @@ Public Class xEMRUpdateDiagnosis
 				Call mvareInstance.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:RunMode", NSManager)
 			If objNode IsNot Nothing Then
@@ -621,6 +632,8 @@ Public Class xEMRUpdateDiagnosis
 				Call mvareRunMode.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
 			If objNode IsNot Nothing Then
@@ -630,6 +643,8 @@ Public Class xEMRUpdateDiagnosis
 				Call mvareErrorStatus.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
 			If objNode IsNot Nothing Then
@@ -639,6 +654,8 @@ Public Class xEMRUpdateDiagnosis
 				Call mvareErrorMessage.LoadXMLNode(objNode)
 				'UPGRADE_NOTE: Object objNode may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				objNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 		End With
 		'UPGRADE_NOTE: Object objElement may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.V90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'

@@ -172,8 +172,8 @@ Public Class xEMRAddDocument
     End Sub
 
     ''' <summary>
-    ''' Only parts found in the loaded element are filled. Parts missing from it are not
-    ''' cleared, so a reused instance keeps parts from an earlier load or assignment.
+    ''' Only parts found in the loaded element are filled. Parts missing from it are
+    ''' cleared, so a reused instance keeps no parts from an earlier load or assignment.
     ''' </summary>
     Private Sub LoadNodes()
 
@@ -194,24 +194,32 @@ Public Class xEMRAddDocument
                 If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
                 Call mvareInstance.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objMyNode = .SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
             If Not (objMyNode Is Nothing) Then
                 If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
                 Call mvareRunMode.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objMyNode = .SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
             If Not (objMyNode Is Nothing) Then
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
                 Call mvareErrorStatus.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objMyNode = .SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
             If Not (objMyNode Is Nothing) Then
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
                 Call mvareErrorMessage.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
 
@@ -536,7 +544,7 @@ Public Class xEMRUpdateDocument
     End Sub
 
     ''' <summary>
-    ''' Only parts present in the element are refilled. Absent parts keep their earlier objects,
+    ''' Only parts present in the element are refilled. Absent parts drop their earlier objects,
     ''' and existing objects are reused.
     ''' </summary>
     Private Sub LoadNodes()
@@ -555,24 +563,32 @@ Public Class xEMRUpdateDocument
                 If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
                 Call mvareInstance.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objMyNode = .SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
             If Not (objMyNode Is Nothing) Then
                 If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
                 Call mvareRunMode.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objMyNode = .SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
             If Not (objMyNode Is Nothing) Then
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
                 Call mvareErrorStatus.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objMyNode = .SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
             If Not (objMyNode Is Nothing) Then
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
                 Call mvareErrorMessage.LoadXMLNode(objMyNode)
                 objMyNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
 

@@ -162,7 +162,7 @@ Public Class xEMRAddDocumentType
 
     ''' <summary>
     ''' Only the first matching element of each name is read. A part absent from the loaded XML
-    ''' leaves any wrapper set earlier in place, so that part is emitted again on the next xmlNode
+    ''' drops any wrapper set earlier, so that part is not emitted again on the next xmlNode
     ''' read. Existing wrappers are reused, not replaced.
     ''' </summary>
     Private Sub LoadNodes()
@@ -180,6 +180,8 @@ Public Class xEMRAddDocumentType
                 End If
                 Call mvareInstance.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -189,6 +191,8 @@ Public Class xEMRAddDocumentType
                 End If
                 Call mvareRunMode.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -198,6 +202,8 @@ Public Class xEMRAddDocumentType
                 End If
                 Call mvareErrorStatus.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -207,6 +213,8 @@ Public Class xEMRAddDocumentType
                 End If
                 Call mvareErrorMessage.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         oAllNodes = Nothing

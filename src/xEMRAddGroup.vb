@@ -130,8 +130,8 @@ Public Class xEMRAddGroup
                     .AppendChild(.ImportNode(objXMLNode, True))
                 End If
 
-                ' Sub-objects that were already set and are missing from the new XML are kept, not
-                ' cleared, so they still appear in the next generated output.
+                ' Sub-objects that were already set and are missing from the new XML are cleared,
+                ' so they do not appear in the next generated output.
                 Call LoadNodes()
             End With
             LoadXMLNode = True
@@ -278,6 +278,8 @@ Public Class xEMRAddGroup
                 End If
                 Call mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not objNode Is Nothing Then
@@ -286,6 +288,8 @@ Public Class xEMRAddGroup
                 End If
                 Call mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not objNode Is Nothing Then
@@ -294,6 +298,8 @@ Public Class xEMRAddGroup
                 End If
                 Call mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not objNode Is Nothing Then
@@ -302,6 +308,8 @@ Public Class xEMRAddGroup
                 End If
                 Call mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         objElem = Nothing

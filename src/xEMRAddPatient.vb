@@ -210,6 +210,8 @@ Public Class xEMRAddPatient
 			End If
 			mvarePatientNamespace.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvarePatientNamespace = Nothing
 		End If 
 		objNode = objXMLElement.selectSingleNode("EMR:Instance", NSManager)
 		If Not objNode Is Nothing Then
@@ -218,6 +220,8 @@ Public Class xEMRAddPatient
 			End If
 			mvareInstance.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareInstance = Nothing
 		End If 
 		objNode = objXMLElement.selectSingleNode("EMR:RunMode", NSManager)
 		If Not objNode Is Nothing Then
@@ -226,6 +230,8 @@ Public Class xEMRAddPatient
 			End If
 			mvareRunMode.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareRunMode = Nothing
 		End If 
 		objNode = objXMLElement.selectSingleNode("EMR:ErrorStatus", NSManager)
 		If Not objNode Is Nothing Then
@@ -234,6 +240,8 @@ Public Class xEMRAddPatient
 			End If
 			mvareErrorStatus.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareErrorStatus = Nothing
 		End If 
 		objNode = objXMLElement.selectSingleNode("EMR:ErrorMessage", NSManager)
 		If Not objNode Is Nothing Then
@@ -242,6 +250,8 @@ Public Class xEMRAddPatient
 			End If
 			mvareErrorMessage.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareErrorMessage = Nothing
 		End If 
 		objNode = objXMLElement.selectSingleNode("EMR:Query", NSManager)
 		If Not objNode Is Nothing Then
@@ -250,6 +260,8 @@ Public Class xEMRAddPatient
 			End If
 			mvareQuery.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareQuery = Nothing
 		End If 
 		objXMLElement = Nothing
 		colNodes = Nothing

@@ -187,8 +187,8 @@ Public Class xEMRAddProcedure
     
     ''' <summary>
     ''' Reads only the first match for each child name, and duplicates are ignored. An existing
-    ''' child object is reloaded in place rather than replaced. A child missing from the input keeps
-    ''' its current object, which is written again on the next xmlNode read.
+    ''' child object is reloaded in place rather than replaced. A child missing from the input drops
+    ''' its current object, which is not written again on the next xmlNode read.
     ''' </summary>
     Private Sub LoadNodes()
         Dim iXMLNode As XmlNode
@@ -208,6 +208,8 @@ Public Class xEMRAddProcedure
                 
                 Call mvareInstance.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             
             iXMLNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -218,6 +220,8 @@ Public Class xEMRAddProcedure
                 
                 Call mvareRunMode.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             
             iXMLNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -228,6 +232,8 @@ Public Class xEMRAddProcedure
                 
                 Call mvareErrorStatus.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             
             iXMLNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -238,6 +244,8 @@ Public Class xEMRAddProcedure
                 
                 Call mvareErrorMessage.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
                 
         End With

@@ -215,6 +215,8 @@ Public Class xEMRAddTemplate
 				'load the node with the new xml data
 				mvareInstance.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			'load <EMR:RunMode> node
 			objXMLNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -226,6 +228,8 @@ Public Class xEMRAddTemplate
 				'load the node with the new xml data
 				mvareRunMode.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			'load <EMR:ErrorStatus> node
 			objXMLNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -237,6 +241,8 @@ Public Class xEMRAddTemplate
 				'load the node with the new xml data
 				mvareErrorStatus.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			'load <EMR:ErrorMessage> node
 			objXMLNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -248,6 +254,8 @@ Public Class xEMRAddTemplate
 				'load the node with the new xml data
 				mvareErrorMessage.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 			'load <EMR:Query> node
 			objXMLNode = .SelectSingleNode("EMR:Query", NSManager)
@@ -259,6 +267,8 @@ Public Class xEMRAddTemplate
 				'load the node with the new xml data
 				mvareQuery.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareQuery = Nothing
 			End If
 		End With
 		objXMLNodes = Nothing

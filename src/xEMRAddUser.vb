@@ -72,7 +72,7 @@ Public Class xEMRAddUser
 	''' <summary>
 	''' Replaces the current content with a deep copy of objXMLNode and reloads the child fields.
 	''' Any exception makes it return False. Child fields whose element is missing from the new node
-	''' keep their earlier objects.
+	''' drop their earlier objects.
 	''' </summary>
 	Public Function LoadXMLNode(ByRef objXMLNode As XmlNode) As Boolean
 		Try 
@@ -242,6 +242,8 @@ Public Class xEMRAddUser
 				End If
 				mvareInstance.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			
 			objNode = .SelectSingleNode("EMR:Global", modxResponseEMR0011VBn40.NSManager)
@@ -251,6 +253,8 @@ Public Class xEMRAddUser
 				End If
 				mvareGlobal.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareGlobal = Nothing
 			End If
 			
 			objNode = .SelectSingleNode("EMR:Active", modxResponseEMR0011VBn40.NSManager)
@@ -260,6 +264,8 @@ Public Class xEMRAddUser
 				End If
 				mvareActive.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareActive = Nothing
 			End If
 			
 			objNode = .SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
@@ -269,6 +275,8 @@ Public Class xEMRAddUser
 				End If
 				mvareRunMode.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			
 			objNode = .SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
@@ -278,6 +286,8 @@ Public Class xEMRAddUser
 				End If
 				mvareErrorStatus.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			
 			objNode = .SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
@@ -287,6 +297,8 @@ Public Class xEMRAddUser
 				End If
 				mvareErrorMessage.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 			
 		End With

@@ -201,8 +201,8 @@ Public Class xEMRDeleteClause
             ' not found, and it is treated as absent.
             If Not objNode Is Nothing Then
                 ' An existing child object is reused and reloaded, not replaced. A child that is
-                ' absent from the new XML keeps its old object, so a later xmlNode read still
-                ' writes it out.
+                ' absent from the new XML drops its old object, so a later xmlNode read does not
+                ' write it out.
                 If mvareInstance Is Nothing Then
                     'Create the new object
                     mvareInstance = New xEMRInstance
@@ -210,6 +210,8 @@ Public Class xEMRDeleteClause
                 ' Load the root node
                 mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If ' if not objnode is nothing
             ' RunMode
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -221,6 +223,8 @@ Public Class xEMRDeleteClause
                 ' Load the root node
                 mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If ' if not objnode is nothing
             ' ErrorStatus
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -232,6 +236,8 @@ Public Class xEMRDeleteClause
                 ' Load the root node
                 mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If ' if not objnode is nothing
             ' ErrorMessage
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -243,6 +249,8 @@ Public Class xEMRDeleteClause
                 ' Load the root node
                 mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If ' if not objnode is nothing
         End With ' mvarxmlelement
         xmlNodes = Nothing

@@ -180,7 +180,7 @@ Public Class xEMRDeleteDiagnosis
 	
 	''' <summary>
 	''' Points mvarXMLElement at the newly loaded root. An existing wrapper is reloaded rather than
-	''' replaced. A wrapper whose element is missing from the new XML keeps its earlier content.
+	''' replaced. A wrapper whose element is missing from the new XML is dropped.
 	''' </summary>
 	Private Sub LoadNodes()
 		Dim objXMLNode As Xml.XmlNode
@@ -196,30 +196,40 @@ Public Class xEMRDeleteDiagnosis
 				If (mvareDiagnosis Is Nothing) Then mvareDiagnosis = New xEMRDiagnosis
 				mvareDiagnosis.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareDiagnosis = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:Instance", NSManager)
 			If Not objXMLNode Is Nothing Then
 				If (mvareInstance Is Nothing) Then mvareInstance = New xEMRInstance
 				mvareInstance.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:RunMode", NSManager)
 			If Not objXMLNode Is Nothing Then
 				If (mvareRunMode Is Nothing) Then mvareRunMode = New xEMRRunMode
 				mvareRunMode.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
 			If Not objXMLNode Is Nothing Then
 				If (mvareErrorStatus Is Nothing) Then mvareErrorStatus = New xEMRErrorStatus
 				mvareErrorStatus.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
 			If Not objXMLNode Is Nothing Then
 				If (mvareErrorMessage Is Nothing) Then mvareErrorMessage = New xEMRErrorMessage
 				mvareErrorMessage.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 		End With
 		objXMLElement = Nothing

@@ -239,14 +239,16 @@ Public Class xEMRDeleteDocument
         oNode = oParent.SelectSingleNode("EMR:Instance", NSManager)
         If Not oNode Is Nothing Then
             ' An existing part object is reused and reloaded rather than replaced. A part missing
-            ' from the loaded XML keeps whatever object was already held, and that object is still
-            ' written out by GenerateXML.
+            ' from the loaded XML drops whatever object was already held, so GenerateXML does not
+            ' write it out.
             If mvareInstance Is Nothing Then
                 mvareInstance = New xEMRInstance
             End If
             mvareInstance.LoadXMLNode(oNode)
                         
             oNode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
         
         'RunMode element
@@ -258,6 +260,8 @@ Public Class xEMRDeleteDocument
             mvareRunMode.LoadXMLNode(oNode)
                         
             oNode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
         
         'ErrorStatus element
@@ -269,6 +273,8 @@ Public Class xEMRDeleteDocument
             mvareErrorStatus.LoadXMLNode(oNode)
                         
             oNode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
         
         'ErrorMessage element
@@ -280,6 +286,8 @@ Public Class xEMRDeleteDocument
             mvareErrorMessage.LoadXMLNode(oNode)
                         
             oNode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
         oParent = Nothing
         oNodes = Nothing

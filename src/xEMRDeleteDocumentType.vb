@@ -188,12 +188,14 @@ Public Class xEMRDeleteDocumentType
 			xmlNode = .selectSingleNode("EMR:Instance", modxResponseEMR0011VBn40.NSManager)
 			If Not xmlNode Is Nothing Then
 				' An existing child object is reloaded, not replaced. A child missing from the
-				' loaded node keeps any earlier object, and GenerateXML writes it back.
+				' loaded node drops any earlier object, so GenerateXML does not write it back.
 				If mvareInstance Is Nothing Then
 					mvareInstance = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRInstance
 				End If
 				mvareInstance.LoadXMLNode(xmlNode)
 				xmlNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			'Load node:eRunMode - RunMode
 			xmlNode = .selectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
@@ -203,6 +205,8 @@ Public Class xEMRDeleteDocumentType
 				End If
 				mvareRunMode.LoadXMLNode(xmlNode)
 				xmlNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			'Load node:eErrorStatus - ErrorStatus
 			xmlNode = .selectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
@@ -212,6 +216,8 @@ Public Class xEMRDeleteDocumentType
 				End If
 				mvareErrorStatus.LoadXMLNode(xmlNode)
 				xmlNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			'Load node:eErrorMessage - ErrorMessage
 			xmlNode = .selectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
@@ -221,6 +227,8 @@ Public Class xEMRDeleteDocumentType
 				End If
 				mvareErrorMessage.LoadXMLNode(xmlNode)
 				xmlNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 		End With
 		oNodes = Nothing

@@ -192,12 +192,14 @@ Public Class xEMRDeleteGroup
             tmpNode = .SelectSingleNode("EMR:Instance", modxResponseEMR0011VBn40.NSManager)
             If Not tmpNode Is Nothing Then
                 ' An existing child object is reused and reloaded. A child missing from the new
-                ' XML keeps its previous object and values.
+                ' XML drops its previous object and values.
                 If mvareInstance Is Nothing Then
                     mvareInstance = New xEMRInstance
                 End If
                 Call mvareInstance.LoadXMLNode(tmpNode)
                 tmpNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             tmpNode = .SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
             If Not tmpNode Is Nothing Then
@@ -206,6 +208,8 @@ Public Class xEMRDeleteGroup
                 End If
                 Call mvareRunMode.LoadXMLNode(tmpNode)
                 tmpNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             tmpNode = .SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
             If Not tmpNode Is Nothing Then
@@ -214,6 +218,8 @@ Public Class xEMRDeleteGroup
                 End If
                 Call mvareErrorStatus.LoadXMLNode(tmpNode)
                 tmpNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             tmpNode = .SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
             If Not tmpNode Is Nothing Then
@@ -222,6 +228,8 @@ Public Class xEMRDeleteGroup
                 End If
                 Call mvareErrorMessage.LoadXMLNode(tmpNode)
                 tmpNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
             '
         End With

@@ -75,8 +75,8 @@ Public Class xEMRDeletePatient
                 ' Nothing leaves the document empty. LoadNodes then fails, the call returns
                 ' False, and the next access creates a fresh element.
                 If Not objXMLNode Is Nothing Then .AppendChild(.ImportNode(objXMLNode, True))
-                ' Parts already held are loaded in place. One missing from the new XML keeps
-                ' its earlier object and is written again.
+                ' Parts already held are loaded in place. One missing from the new XML drops
+                ' its earlier object and is not written again.
                 Call LoadNodes()
             End With
             LoadXMLNode = True
@@ -186,24 +186,32 @@ Public Class xEMRDeletePatient
                 If mvareInstance Is Nothing Then mvareInstance = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRInstance
                 Call mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not objNode Is Nothing Then
                 If mvareRunMode Is Nothing Then mvareRunMode = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRRunMode
                 Call mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not objNode Is Nothing Then
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRErrorStatus
                 Call mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not objNode Is Nothing Then
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRErrorMessage
                 Call mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         objNodeList = Nothing

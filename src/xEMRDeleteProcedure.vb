@@ -179,6 +179,8 @@ Public Class xEMRDeleteProcedure
                 If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
                 mvareInstance.LoadXMLNode(oParent)
                 oParent = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             'non-repeating complextype/element/collection
             oParent = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -186,6 +188,8 @@ Public Class xEMRDeleteProcedure
                 If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
                 mvareRunMode.LoadXMLNode(oParent)
                 oParent = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             'non-repeating complextype/element/collection
             oParent = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -193,6 +197,8 @@ Public Class xEMRDeleteProcedure
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
                 mvareErrorStatus.LoadXMLNode(oParent)
                 oParent = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             'non-repeating complextype/element/collection
             oParent = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -200,6 +206,8 @@ Public Class xEMRDeleteProcedure
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
                 mvareErrorMessage.LoadXMLNode(oParent)
                 oParent = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         nlParent = Nothing

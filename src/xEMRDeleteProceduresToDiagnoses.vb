@@ -206,10 +206,11 @@ Public Class xEMRDeleteProceduresToDiagnoses
 
         With Me.mvarXMLElement
             objNode = .SelectSingleNode("EMR:Instance", modxResponseEMR0011VBn40.NSManager)
-            ' A child missing from the loaded XML keeps whatever object it already had, so
-            ' values from an earlier load or set in code still appear in the next xmlNode
+            ' A child missing from the loaded XML drops whatever object it already had, so
+            ' values from an earlier load or set in code do not appear in the next xmlNode
             ' output.
             If objNode Is Nothing Then
+                Me.mvareInstance = Nothing
             Else
                 ' An existing child object is reloaded in place rather than replaced, so
                 ' references callers already hold see the new values.
@@ -226,6 +227,7 @@ Public Class xEMRDeleteProceduresToDiagnoses
 
             objNode = .SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
             If objNode Is Nothing Then
+                Me.mvareRunMode = Nothing
             Else
                 If Me.mvareRunMode Is Nothing Then
                     Me.mvareRunMode = New xEMRRunMode()
@@ -238,6 +240,7 @@ Public Class xEMRDeleteProceduresToDiagnoses
 
             objNode = .SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
             If objNode Is Nothing Then
+                Me.mvareErrorStatus = Nothing
             Else
                 If Me.mvareErrorStatus Is Nothing Then
                     Me.mvareErrorStatus = New xEMRErrorStatus()
@@ -250,6 +253,7 @@ Public Class xEMRDeleteProceduresToDiagnoses
 
             objNode = .SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
             If objNode Is Nothing Then
+                Me.mvareErrorMessage = Nothing
             Else
                 If Me.mvareErrorMessage Is Nothing Then
                     Me.mvareErrorMessage = New xEMRErrorMessage()

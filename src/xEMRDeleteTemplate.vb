@@ -211,13 +211,15 @@ Private mvarClsNamespace As String
 
         xNode = mvarXMLElement.SelectSingleNode("EMR:Instance", NSManager)
         If Not xNode Is Nothing Then
-            ' Existing wrappers are reused. A child missing from the loaded XML leaves any earlier
-            ' wrapper in place, and that wrapper is still written by GenerateXML.
+            ' Existing wrappers are reused. A child missing from the loaded XML drops any earlier
+            ' wrapper, so GenerateXML does not write it.
             If mvareInstance Is Nothing Then
                 mvareInstance = New xEMRInstance
             End If
             mvareInstance.LoadXMLNode(xNode)
             xNode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
 
         xNode = mvarXMLElement.SelectSingleNode("EMR:RunMode", NSManager)
@@ -227,6 +229,8 @@ Private mvarClsNamespace As String
             End If
             mvareRunMode.LoadXMLNode(xNode)
             xNode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
 
         xNode = mvarXMLElement.SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -236,6 +240,8 @@ Private mvarClsNamespace As String
             End If
             mvareErrorStatus.LoadXMLNode(xNode)
             xNode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
 
         xNode = mvarXMLElement.SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -245,6 +251,8 @@ Private mvarClsNamespace As String
             End If
             mvareErrorMessage.LoadXMLNode(xNode)
             xNode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
 
         xChildNodes = Nothing

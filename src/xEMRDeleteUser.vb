@@ -167,8 +167,8 @@ Public Class xEMRDeleteUser
         '/   If the new node has children with the same name as a child that exists for this object, set it's XML
         objXMLCurrentElement = Me.mvarXMLElement
         ' The "EMR" prefix here must resolve through NSManager. When a child is absent from the
-        ' loaded node, the existing child object is kept as it was. Values from an earlier load or
-        ' assignment therefore carry into the next GenerateXML.
+        ' loaded node, the existing child object is dropped. Values from an earlier load or
+        ' assignment therefore do not carry into the next GenerateXML.
         objXMLNode = objXMLCurrentElement.SelectSingleNode("EMR:Instance", NSManager)
         If objXMLNode IsNot Nothing Then
             If Me.mvareInstance Is Nothing Then
@@ -176,6 +176,8 @@ Public Class xEMRDeleteUser
             End If
             Me.mvareInstance.LoadXMLNode(objXMLNode)
             objXMLNode = Nothing
+        Else
+            Me.mvareInstance = Nothing
         End If
         objXMLNode = objXMLCurrentElement.SelectSingleNode("EMR:RunMode", NSManager)
         If objXMLNode IsNot Nothing Then
@@ -184,6 +186,8 @@ Public Class xEMRDeleteUser
             End If
             Me.mvareRunMode.LoadXMLNode(objXMLNode)
             objXMLNode = Nothing
+        Else
+            Me.mvareRunMode = Nothing
         End If
         objXMLNode = objXMLCurrentElement.SelectSingleNode("EMR:ErrorStatus", NSManager)
         If objXMLNode IsNot Nothing Then
@@ -192,6 +196,8 @@ Public Class xEMRDeleteUser
             End If
             Me.mvareErrorStatus.LoadXMLNode(objXMLNode)
             objXMLNode = Nothing
+        Else
+            Me.mvareErrorStatus = Nothing
         End If
         objXMLNode = objXMLCurrentElement.SelectSingleNode("EMR:ErrorMessage", NSManager)
         If objXMLNode IsNot Nothing Then
@@ -200,6 +206,8 @@ Public Class xEMRDeleteUser
             End If
             Me.mvareErrorMessage.LoadXMLNode(objXMLNode)
             objXMLNode = Nothing
+        Else
+            Me.mvareErrorMessage = Nothing
         End If
         '/   Destroy the local variables
         objXMLCurrentElement = Nothing

@@ -203,41 +203,53 @@ Public Class xEMRGetAddressDetails
             ' Jump to the next child element and check for multiples...
             objNode = .selectSingleNode("EMR:AddressDetails", NSManager)
             ' An existing part object is reused and reloaded in place. A part absent from the
-            ' input is not cleared and will still be written by the next GenerateXML.
+            ' input is cleared and is not written by the next GenerateXML.
             If Not objNode Is Nothing Then
                 If mvareAddressDetails Is Nothing Then mvareAddressDetails = New xEMRAddressDetails
                 Call mvareAddressDetails.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareAddressDetails = Nothing
             End If
             objNode = .selectSingleNode("EMR:AddressDetailsNamespace", NSManager)
             If Not objNode Is Nothing Then
                 If mvareAddressDetailsNamespace Is Nothing Then mvareAddressDetailsNamespace = New xEMRAddressDetailsNamespace
                 Call mvareAddressDetailsNamespace.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareAddressDetailsNamespace = Nothing
             End If
             objNode = .selectSingleNode("EMR:RunMode", NSManager)
             If Not objNode Is Nothing Then
                 If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
                 Call mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .selectSingleNode("EMR:ErrorStatus", NSManager)
             If Not objNode Is Nothing Then
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
                 Call mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .selectSingleNode("EMR:ErrorMessage", NSManager)
             If Not objNode Is Nothing Then
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
                 Call mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
             objNode = .selectSingleNode("EMR:Query", NSManager)
             If Not objNode Is Nothing Then
                 If mvareQuery Is Nothing Then mvareQuery = New xEMRQuery
                 Call mvareQuery.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
         End With
         objNodeList = Nothing

@@ -361,8 +361,7 @@ Public Class xEMRGetClause
     ''' <summary>
     ''' Maps each known child element onto its child object. A child object is created only when its
     ''' element is present, and an existing object is reused and reloaded. An object whose element
-    ''' is absent is left as it was, so loading does not clear children that were set or loaded
-    ''' before.
+    ''' is absent is dropped, so loading clears children that were set or loaded before.
     ''' </summary>
     Private Sub LoadNodes()
         ' This must run before the queries because LoadXMLNode has just replaced the document
@@ -382,6 +381,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareName.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareName = Nothing
             End If
             oNode = .SelectSingleNode("EMR:Procedure", NSManager)
             If Not (oNode Is Nothing) Then
@@ -390,6 +391,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareProcedure.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareProcedure = Nothing
             End If
             oNode = .SelectSingleNode("EMR:Category", NSManager)
             If Not (oNode Is Nothing) Then
@@ -398,6 +401,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareCategory.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareCategory = Nothing
             End If
             oNode = .SelectSingleNode("EMR:Content", NSManager)
             If Not (oNode Is Nothing) Then
@@ -406,6 +411,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareContent.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareContent = Nothing
             End If
             oNode = .SelectSingleNode("EMR:Instance", NSManager)
             If Not (oNode Is Nothing) Then
@@ -414,6 +421,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareInstance.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             oNode = .SelectSingleNode("EMR:CreatedDate", NSManager)
             If Not (oNode Is Nothing) Then
@@ -422,6 +431,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareCreatedDate.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareCreatedDate = Nothing
             End If
             oNode = .SelectSingleNode("EMR:CreatedBy", NSManager)
             If Not (oNode Is Nothing) Then
@@ -430,6 +441,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareCreatedBy.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareCreatedBy = Nothing
             End If
             oNode = .SelectSingleNode("EMR:UpdatedDate", NSManager)
             If Not (oNode Is Nothing) Then
@@ -438,6 +451,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareUpdatedDate.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareUpdatedDate = Nothing
             End If
             oNode = .SelectSingleNode("EMR:UpdatedBy", NSManager)
             If Not (oNode Is Nothing) Then
@@ -446,6 +461,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareUpdatedBy.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareUpdatedBy = Nothing
             End If
             oNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not (oNode Is Nothing) Then
@@ -454,6 +471,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareRunMode.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             oNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not (oNode Is Nothing) Then
@@ -462,6 +481,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareErrorStatus.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             oNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not (oNode Is Nothing) Then
@@ -470,6 +491,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareErrorMessage.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
             oNode = .SelectSingleNode("EMR:Query", NSManager)
             If Not (oNode Is Nothing) Then
@@ -478,6 +501,8 @@ Public Class xEMRGetClause
                 End If
                 Call mvareQuery.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
         End With
         colNodes = Nothing

@@ -229,6 +229,8 @@ Private Sub LoadNodes()
       End If
       Call Me.mvareClauses.LoadXMLNode(mvarcNode)
       mvarcNode = Nothing
+    Else
+      Me.mvareClauses = Nothing
     End If
 
     ' ClausesNamespace node
@@ -239,6 +241,8 @@ Private Sub LoadNodes()
       End If
       Call Me.mvareClausesNamespace.LoadXMLNode(mvarcNode)
       mvarcNode = Nothing
+    Else
+      Me.mvareClausesNamespace = Nothing
     End If
 
     ' Instance node
@@ -249,6 +253,8 @@ Private Sub LoadNodes()
       End If
       Call Me.mvareInstance.LoadXMLNode(mvarcNode)
       mvarcNode = Nothing
+    Else
+      Me.mvareInstance = Nothing
     End If
 
     ' RunMode node
@@ -259,6 +265,8 @@ Private Sub LoadNodes()
       End If
       Call Me.mvareRunMode.LoadXMLNode(mvarcNode)
       mvarcNode = Nothing
+    Else
+      Me.mvareRunMode = Nothing
     End If
 
     ' ErrorStatus node
@@ -269,6 +277,8 @@ Private Sub LoadNodes()
       End If
       Call Me.mvareErrorStatus.LoadXMLNode(mvarcNode)
       mvarcNode = Nothing
+    Else
+      Me.mvareErrorStatus = Nothing
     End If
 
     ' ErrorMessage node
@@ -279,6 +289,8 @@ Private Sub LoadNodes()
       End If
       Call Me.mvareErrorMessage.LoadXMLNode(mvarcNode)
       mvarcNode = Nothing
+    Else
+      Me.mvareErrorMessage = Nothing
     End If
 
     ' Query node
@@ -289,6 +301,8 @@ Private Sub LoadNodes()
       End If
       Call Me.mvareQuery.LoadXMLNode(mvarcNode)
       mvarcNode = Nothing
+    Else
+      Me.mvareQuery = Nothing
     End If
   End With
 

@@ -198,8 +198,8 @@ Public Class xEMRGetDiagnoses
 
 
     ''' <summary>
-    ''' Only child elements present in the loaded node are read. A child object already set keeps
-    ''' its old content when the matching element is absent. When the element is present, the
+    ''' Only child elements present in the loaded node are read. A child object already set is
+    ''' dropped when the matching element is absent. When the element is present, the
     ''' existing object is reused and reloaded rather than replaced.
     ''' </summary>
     Private Sub LoadNodes()
@@ -216,6 +216,8 @@ Public Class xEMRGetDiagnoses
                 If mvareDiagnoses Is Nothing Then mvareDiagnoses = New xEMRDiagnoses
                 Call mvareDiagnoses.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareDiagnoses = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:DiagnosesNamespace", NSManager)
@@ -223,6 +225,8 @@ Public Class xEMRGetDiagnoses
                 If mvareDiagnosesNamespace Is Nothing Then mvareDiagnosesNamespace = New xEMRDiagnosesNamespace
                 Call mvareDiagnosesNamespace.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareDiagnosesNamespace = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:Instance", NSManager)
@@ -230,6 +234,8 @@ Public Class xEMRGetDiagnoses
                 If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
                 Call mvareInstance.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -237,6 +243,8 @@ Public Class xEMRGetDiagnoses
                 If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
                 Call mvareRunMode.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -244,6 +252,8 @@ Public Class xEMRGetDiagnoses
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
                 Call mvareErrorStatus.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -251,6 +261,8 @@ Public Class xEMRGetDiagnoses
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
                 Call mvareErrorMessage.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:Query", NSManager)
@@ -258,6 +270,8 @@ Public Class xEMRGetDiagnoses
                 If mvareQuery Is Nothing Then mvareQuery = New xEMRQuery
                 Call mvareQuery.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
 
         End With

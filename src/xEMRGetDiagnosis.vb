@@ -257,71 +257,93 @@ Public Class xEMRGetDiagnosis
             objNode = .SelectSingleNode("EMR:Diagnosis", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 ' An existing wrapper is reused and reloaded. A child missing from the new XML
-                ' keeps its old wrapper, so values from an earlier load or set stay and are
-                ' written out again by GenerateXML.
+                ' drops its old wrapper, so values from an earlier load or set are not written
+                ' out again by GenerateXML.
                 If (mvareDiagnosis Is Nothing) Then mvareDiagnosis = New xEMRDiagnosis
                 mvareDiagnosis.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareDiagnosis = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ICD", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareICD Is Nothing) Then mvareICD = New xEMRICD
                 mvareICD.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareICD = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Notes", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareNotes Is Nothing) Then mvareNotes = New xEMRNotes
                 mvareNotes.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareNotes = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Instance", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareInstance Is Nothing) Then mvareInstance = New xEMRInstance
                 mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objNode = .SelectSingleNode("EMR:CreatedDate", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareCreatedDate Is Nothing) Then mvareCreatedDate = New xEMRCreatedDate
                 mvareCreatedDate.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareCreatedDate = Nothing
             End If
             objNode = .SelectSingleNode("EMR:CreatedBy", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareCreatedBy Is Nothing) Then mvareCreatedBy = New xEMRCreatedBy
                 mvareCreatedBy.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareCreatedBy = Nothing
             End If
             objNode = .SelectSingleNode("EMR:UpdatedDate", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareUpdatedDate Is Nothing) Then mvareUpdatedDate = New xEMRUpdatedDate
                 mvareUpdatedDate.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareUpdatedDate = Nothing
             End If
             objNode = .SelectSingleNode("EMR:UpdatedBy", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareUpdatedBy Is Nothing) Then mvareUpdatedBy = New xEMRUpdatedBy
                 mvareUpdatedBy.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareUpdatedBy = Nothing
             End If
             objNode = .SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareRunMode Is Nothing) Then mvareRunMode = New xEMRRunMode
                 mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareErrorStatus Is Nothing) Then mvareErrorStatus = New xEMRErrorStatus
                 mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
             If (Not (objNode Is Nothing)) Then
                 If (mvareErrorMessage Is Nothing) Then mvareErrorMessage = New xEMRErrorMessage
                 mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         objNodes = Nothing

@@ -452,8 +452,8 @@ Public Class xEMRGetDocument
 
     ''' <summary>
     ''' Fills a wrapper for each known child of the loaded root. A wrapper whose element is absent
-    ''' from the loaded XML is not cleared. Its value from an earlier load or assignment is kept and
-    ''' is written out again by GenerateXML.
+    ''' from the loaded XML is cleared. Its value from an earlier load or assignment is not written
+    ''' out again by GenerateXML.
     ''' </summary>
     Private Sub LoadNodes()
         Dim objChildNode As System.Xml.XmlNode
@@ -475,6 +475,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareDocumentID.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareDocumentID = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:DocumentTitle", NSManager)
@@ -484,6 +486,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareDocumentTitle.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareDocumentTitle = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:DocumentType", NSManager)
@@ -493,6 +497,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareDocumentType.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareDocumentType = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:DocumentCategory", NSManager)
@@ -502,6 +508,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareDocumentCategory.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareDocumentCategory = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:MedicalRecordNumber", NSManager)
@@ -511,6 +519,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareMedicalRecordNumber.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareMedicalRecordNumber = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:PatientName", NSManager)
@@ -520,6 +530,8 @@ Public Class xEMRGetDocument
                 End If
                 mvarePatientName.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvarePatientName = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:PatientID", NSManager)
@@ -529,6 +541,8 @@ Public Class xEMRGetDocument
                 End If
                 mvarePatientID.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvarePatientID = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:Procedure", NSManager)
@@ -538,6 +552,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareProcedure.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareProcedure = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:FirstName", NSManager)
@@ -547,6 +563,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareFirstName.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareFirstName = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:LastName", NSManager)
@@ -556,6 +574,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareLastName.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareLastName = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:MiddleName", NSManager)
@@ -565,6 +585,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareMiddleName.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareMiddleName = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:DocumentProcedures", NSManager)
@@ -574,6 +596,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareDocumentProcedures.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareDocumentProcedures = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:Document", NSManager)
@@ -583,6 +607,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareDocument.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareDocument = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:Extension", NSManager)
@@ -592,6 +618,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareExtension.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareExtension = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:HasAudio", NSManager)
@@ -601,6 +629,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareHasAudio.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareHasAudio = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:Transcription", NSManager)
@@ -610,6 +640,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareTranscription.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareTranscription = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:Signature", NSManager)
@@ -619,6 +651,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareSignature.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareSignature = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:Instance", NSManager)
@@ -628,6 +662,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareInstance.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:CreatedDate", NSManager)
@@ -637,6 +673,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareCreatedDate.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareCreatedDate = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:CreatedBy", NSManager)
@@ -646,6 +684,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareCreatedBy.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareCreatedBy = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:UpdatedDate", NSManager)
@@ -655,6 +695,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareUpdatedDate.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareUpdatedDate = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:UpdatedBy", NSManager)
@@ -664,6 +706,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareUpdatedBy.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareUpdatedBy = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -673,6 +717,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareRunMode.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -682,6 +728,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareErrorStatus.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
 
             objChildNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -691,6 +739,8 @@ Public Class xEMRGetDocument
                 End If
                 mvareErrorMessage.LoadXMLNode(objChildNode)
                 objChildNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
 
         End With

@@ -249,8 +249,8 @@ Public Class xEMRGetDocumentType
 			objXMLNode = .SelectSingleNode("EMR:DocumentType", NSManager)
 			If Not objXMLNode Is Nothing Then
 				' An existing child object is reused, not replaced. When an element is missing
-				' from the loaded node, the object from earlier state is kept and written again on
-				' the next generation.
+				' from the loaded node, the object from earlier state is dropped and not written
+				' again on the next generation.
 				If mvareDocumentType Is Nothing Then
 					mvareDocumentType = New xEMRDocumentType
 				End If
@@ -258,6 +258,8 @@ Public Class xEMRGetDocumentType
 				mvareDocumentType.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareDocumentType = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:Instance", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -268,6 +270,8 @@ Public Class xEMRGetDocumentType
 				mvareInstance.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:CreatedDate", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -278,6 +282,8 @@ Public Class xEMRGetDocumentType
 				mvareCreatedDate.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareCreatedDate = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:CreatedBy", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -288,6 +294,8 @@ Public Class xEMRGetDocumentType
 				mvareCreatedBy.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareCreatedBy = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:UpdatedDate", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -298,6 +306,8 @@ Public Class xEMRGetDocumentType
 				mvareUpdatedDate.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareUpdatedDate = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:UpdatedBy", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -308,6 +318,8 @@ Public Class xEMRGetDocumentType
 				mvareUpdatedBy.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareUpdatedBy = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:RunMode", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -318,6 +330,8 @@ Public Class xEMRGetDocumentType
 				mvareRunMode.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -328,6 +342,8 @@ Public Class xEMRGetDocumentType
 				mvareErrorStatus.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
 			If Not objXMLNode Is Nothing Then
@@ -338,6 +354,8 @@ Public Class xEMRGetDocumentType
 				mvareErrorMessage.LoadXMLNode(objXMLNode)
 				
 				objXMLNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 			
 			

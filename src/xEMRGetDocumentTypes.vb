@@ -253,6 +253,8 @@ Public Class xEMRGetDocumentTypes
 
                 mvareDocumentTypes.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareDocumentTypes = Nothing
             End If
             oNode = .SelectSingleNode("EMR:DocumentTypesNamespace", NSManager)
             If Not oNode Is Nothing Then
@@ -263,6 +265,8 @@ Public Class xEMRGetDocumentTypes
 
                 mvareDocumentTypesNamespace.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareDocumentTypesNamespace = Nothing
             End If
             oNode = .SelectSingleNode("EMR:Instance", NSManager)
             If Not oNode Is Nothing Then
@@ -273,6 +277,8 @@ Public Class xEMRGetDocumentTypes
 
                 mvareInstance.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             oNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not oNode Is Nothing Then
@@ -283,6 +289,8 @@ Public Class xEMRGetDocumentTypes
 
                 mvareRunMode.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             oNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not oNode Is Nothing Then
@@ -293,6 +301,8 @@ Public Class xEMRGetDocumentTypes
 
                 mvareErrorStatus.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             oNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not oNode Is Nothing Then
@@ -303,6 +313,8 @@ Public Class xEMRGetDocumentTypes
 
                 mvareErrorMessage.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
             oNode = .SelectSingleNode("EMR:Query", NSManager)
             If Not oNode Is Nothing Then
@@ -313,6 +325,8 @@ Public Class xEMRGetDocumentTypes
 
                 mvareQuery.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
         End With
         oElement = Nothing

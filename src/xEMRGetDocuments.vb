@@ -215,52 +215,68 @@ Public Class xEMRGetDocuments
 			objXMLNode = .SelectSingleNode("EMR:Transcriptionist", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				' An existing part object is reused and reloaded. A part absent from the input
-				' keeps whatever object it held before, so GenerateXML still writes it.
+				' drops whatever object it held before, so GenerateXML does not write it.
 				If mvareTranscriptionist Is Nothing Then mvareTranscriptionist = New xEMRTranscriptionist()
 				mvareTranscriptionist.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareTranscriptionist = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:Documents", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				If mvareDocuments Is Nothing Then mvareDocuments = New xEMRDocuments()
 				mvareDocuments.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareDocuments = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:DocumentsNamespace", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				If mvareDocumentsNamespace Is Nothing Then mvareDocumentsNamespace = New xEMRDocumentsNamespace()
 				mvareDocumentsNamespace.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareDocumentsNamespace = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:Instance", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance()
 				mvareInstance.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode()
 				mvareRunMode.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus()
 				mvareErrorStatus.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage()
 				mvareErrorMessage.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 			objXMLNode = .SelectSingleNode("EMR:Query", modxResponseEMR0011VBn40.NSManager)
 			If objXMLNode IsNot Nothing Then
 				If mvareQuery Is Nothing Then mvareQuery = New xEMRQuery()
 				mvareQuery.LoadXMLNode(objXMLNode)
 				objXMLNode = Nothing
+			Else
+				mvareQuery = Nothing
 			End If
 		End With
 

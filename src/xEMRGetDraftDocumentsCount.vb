@@ -233,13 +233,15 @@ ProcError:
         objChildNode = objParentNode.SelectSingleNode("EMR:DocumentsCount", NSManager)
         If (objChildNode Is Nothing) = False Then
             ' An existing wrapper is reused rather than replaced. A child missing from the
-            ' loaded XML leaves any wrapper already held untouched, so GenerateXML will still
-            ' write that child.
+            ' loaded XML drops any wrapper already held, so GenerateXML will not write that
+            ' child.
             If (mvareDocumentsCount Is Nothing) = True Then
                 mvareDocumentsCount = New xEMRDocumentsCount
             End If
             Call mvareDocumentsCount.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareDocumentsCount = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:Instance", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -248,6 +250,8 @@ ProcError:
             End If
             Call mvareInstance.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:RunMode", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -256,6 +260,8 @@ ProcError:
             End If
             Call mvareRunMode.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:ErrorStatus", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -264,6 +270,8 @@ ProcError:
             End If
             Call mvareErrorStatus.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:ErrorMessage", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -272,6 +280,8 @@ ProcError:
             End If
             Call mvareErrorMessage.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
 
         objParentNode = Nothing
@@ -685,13 +695,15 @@ ProcError:
 
         objChildNode = objParentNode.SelectSingleNode("EMR:DocumentsCount", NSManager)
         If (objChildNode Is Nothing) = False Then
-            ' An existing wrapper is reused. A child absent from the loaded XML leaves its
-            ' wrapper as it was, and GenerateXML still writes it.
+            ' An existing wrapper is reused. A child absent from the loaded XML drops its
+            ' wrapper, and GenerateXML does not write it.
             If (mvareDocumentsCount Is Nothing) = True Then
                 mvareDocumentsCount = New xEMRDocumentsCount
             End If
             Call mvareDocumentsCount.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareDocumentsCount = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:Instance", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -700,6 +712,8 @@ ProcError:
             End If
             Call mvareInstance.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:RunMode", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -708,6 +722,8 @@ ProcError:
             End If
             Call mvareRunMode.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:ErrorStatus", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -716,6 +732,8 @@ ProcError:
             End If
             Call mvareErrorStatus.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
         objChildNode = objParentNode.SelectSingleNode("EMR:ErrorMessage", NSManager)
         If (objChildNode Is Nothing) = False Then
@@ -724,6 +742,8 @@ ProcError:
             End If
             Call mvareErrorMessage.LoadXMLNode(objChildNode)
             objChildNode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
 
         objParentNode = Nothing

@@ -82,8 +82,7 @@ Public Class xEMRGetGroup
                 ' The node comes from another document, so it has to be imported, not appended.
                 .AppendChild(.ImportNode(objXMLNode, True))
             End If
-            ' Child objects whose elements are absent from the new node are not cleared. They keep
-            ' whatever they held before.
+            ' Child objects whose elements are absent from the new node are cleared.
             LoadNodes()
         End With
         LoadXMLNode = True
@@ -256,6 +255,8 @@ Public Class xEMRGetGroup
       ' False.
       mvareGroup.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareGroup = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:Instance", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -264,6 +265,8 @@ Public Class xEMRGetGroup
       End If
       mvareInstance.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareInstance = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:Role", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -272,6 +275,8 @@ Public Class xEMRGetGroup
       End If
       mvareRole.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareRole = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:GroupUsers", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -280,6 +285,8 @@ Public Class xEMRGetGroup
       End If
       mvareGroupUsers.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareGroupUsers = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:CreatedDateTime", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -288,6 +295,8 @@ Public Class xEMRGetGroup
       End If
       mvareCreatedDateTime.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareCreatedDateTime = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:CreatedBy", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -296,6 +305,8 @@ Public Class xEMRGetGroup
       End If
       mvareCreatedBy.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareCreatedBy = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:UpdatedDateTime", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -304,6 +315,8 @@ Public Class xEMRGetGroup
       End If
       mvareUpdatedDateTime.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareUpdatedDateTime = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:UpdatedBy", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -312,6 +325,8 @@ Public Class xEMRGetGroup
       End If
       mvareUpdatedBy.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareUpdatedBy = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:RunMode", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -320,6 +335,8 @@ Public Class xEMRGetGroup
       End If
       mvareRunMode.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareRunMode = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:ErrorStatus", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -328,6 +345,8 @@ Public Class xEMRGetGroup
       End If
       mvareErrorStatus.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareErrorStatus = Nothing
     End If
     oNode = oElement.SelectSingleNode("EMR:ErrorMessage", modxResponseEMR0011VBn40.NSManager)
     If Not (oNode Is Nothing) Then
@@ -336,6 +355,8 @@ Public Class xEMRGetGroup
       End If
       mvareErrorMessage.LoadXMLNode(oNode)
       oNode = Nothing
+    Else
+      mvareErrorMessage = Nothing
     End If
     oElement = Nothing
     oNodeList = Nothing

@@ -209,8 +209,8 @@ Public Class xEMRGetGroups
         Dim objNodeList As System.Xml.XmlNodeList
         Dim objRootNode As System.Xml.XmlElement
         ' Members found in the XML are loaded into the existing instance, so references handed
-        ' out earlier stay valid. Members absent from the XML keep what they held before and
-        ' are emitted again by GenerateXML.
+        ' out earlier stay valid. Members absent from the XML are dropped and not emitted by
+        ' GenerateXML.
         mvarXMLElement = mvarXMLDOM.DocumentElement
         With mvarXMLElement
             ' Look for each child node and instantiate.
@@ -222,6 +222,8 @@ Public Class xEMRGetGroups
                 ' Pass the node reference.
                 mvareGroups.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareGroups = Nothing
             End If
             objNode = .SelectSingleNode("EMR:GroupsNamespace", NSManager)
             If Not objNode Is Nothing Then
@@ -231,6 +233,8 @@ Public Class xEMRGetGroups
                 ' Pass the node reference.
                 mvareGroupsNamespace.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareGroupsNamespace = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Instance", NSManager)
             If Not objNode Is Nothing Then
@@ -240,6 +244,8 @@ Public Class xEMRGetGroups
                 ' Pass the node reference.
                 mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not objNode Is Nothing Then
@@ -249,6 +255,8 @@ Public Class xEMRGetGroups
                 ' Pass the node reference.
                 mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not objNode Is Nothing Then
@@ -258,6 +266,8 @@ Public Class xEMRGetGroups
                 ' Pass the node reference.
                 mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not objNode Is Nothing Then
@@ -267,6 +277,8 @@ Public Class xEMRGetGroups
                 ' Pass the node reference.
                 mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Query", NSManager)
             If Not objNode Is Nothing Then
@@ -276,6 +288,8 @@ Public Class xEMRGetGroups
                 ' Pass the node reference.
                 mvareQuery.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
         End With
         objRootNode = Nothing

@@ -286,76 +286,100 @@ Private Sub LoadNodes()
         clsNode = .SelectSingleNode("EMR:PatientID", NSManager)
         If (Not (clsNode Is Nothing)) Then
             ' An existing sub-object is reused and reloaded. One whose element is missing from the
-            ' new XML keeps its earlier content rather than being cleared.
+            ' new XML is cleared.
             If mvarePatientID Is Nothing Then mvarePatientID = New xEMRPatientID
             mvarePatientID.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvarePatientID = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:Patient", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvarePatient Is Nothing Then mvarePatient = New xEMRPatient
             mvarePatient.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvarePatient = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:PatientNamespace", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvarePatientNamespace Is Nothing Then mvarePatientNamespace = New xEMRPatientNamespace
             mvarePatientNamespace.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvarePatientNamespace = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:Instance", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
             mvareInstance.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:CreatedDate", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareCreatedDate Is Nothing Then mvareCreatedDate = New xEMRCreatedDate
             mvareCreatedDate.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareCreatedDate = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:CreatedBy", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareCreatedBy Is Nothing Then mvareCreatedBy = New xEMRCreatedBy
             mvareCreatedBy.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareCreatedBy = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:UpdatedDate", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareUpdatedDate Is Nothing Then mvareUpdatedDate = New xEMRUpdatedDate
             mvareUpdatedDate.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareUpdatedDate = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:UpdatedBy", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareUpdatedBy Is Nothing Then mvareUpdatedBy = New xEMRUpdatedBy
             mvareUpdatedBy.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareUpdatedBy = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:RunMode", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
             mvareRunMode.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
             mvareErrorStatus.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
             mvareErrorMessage.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
         clsNode = .SelectSingleNode("EMR:Query", NSManager)
         If (Not (clsNode Is Nothing)) Then
             If mvareQuery Is Nothing Then mvareQuery = New xEMRQuery
             mvareQuery.LoadXMLNode(clsNode)
             clsNode = Nothing
+        Else
+            mvareQuery = Nothing
         End If
     End With
     listNode = Nothing

@@ -221,13 +221,15 @@ Public Class xEMRGetPatients
             objNext = .SelectSingleNode("EMR:Patients", NSManager)
             If Not objNext Is Nothing Then
                 ' An existing wrapper is reused and reloaded rather than replaced. A part that
-                ' is absent from the loaded XML leaves any wrapper already held unchanged, so
-                ' GenerateXML still writes it.
+                ' is absent from the loaded XML drops any wrapper already held, so GenerateXML
+                ' does not write it.
                 If mvarePatients Is Nothing Then
                     mvarePatients = New xEMRPatients
                 End If
                 mvarePatients.LoadXMLNode(objNext)
                 objNext = Nothing
+            Else
+                mvarePatients = Nothing
             End If
 
             'ePatientsNamespace - created on demand
@@ -238,6 +240,8 @@ Public Class xEMRGetPatients
                 End If
                 mvarePatientsNamespace.LoadXMLNode(objNext)
                 objNext = Nothing
+            Else
+                mvarePatientsNamespace = Nothing
             End If
 
             'eInstance - created on demand
@@ -248,6 +252,8 @@ Public Class xEMRGetPatients
                 End If
                 mvareInstance.LoadXMLNode(objNext)
                 objNext = Nothing
+            Else
+                mvareInstance = Nothing
             End If
 
             'eRunMode - created on demand
@@ -258,6 +264,8 @@ Public Class xEMRGetPatients
                 End If
                 mvareRunMode.LoadXMLNode(objNext)
                 objNext = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
 
             'eErrorStatus - created on demand
@@ -268,6 +276,8 @@ Public Class xEMRGetPatients
                 End If
                 mvareErrorStatus.LoadXMLNode(objNext)
                 objNext = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
 
             'eErrorMessage - created on demand
@@ -278,6 +288,8 @@ Public Class xEMRGetPatients
                 End If
                 mvareErrorMessage.LoadXMLNode(objNext)
                 objNext = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
 
             'eQuery - created on demand
@@ -288,6 +300,8 @@ Public Class xEMRGetPatients
                 End If
                 mvareQuery.LoadXMLNode(objNext)
                 objNext = Nothing
+            Else
+                mvareQuery = Nothing
             End If
 
         End With

@@ -250,8 +250,8 @@ Public Sub New()
                         NSManager)
                         If Not objNode Is Nothing Then
                             ' An existing child object is reused and reloaded rather than
-                            ' replaced. A part that is missing from the loaded node keeps whatever
-                            ' object it had before, so its old content is written on the next
+                            ' replaced. A part that is missing from the loaded node drops whatever
+                            ' object it had before, so its old content is not written on the next
                             ' generation.
                             If mvareDocumentsCount Is Nothing Then
                                 mvareDocumentsCount = New xEMRDocumentsCount
@@ -260,6 +260,8 @@ Public Sub New()
                             ' does not make this load return False.
                             mvareDocumentsCount.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareDocumentsCount = Nothing
                         End If
                         objNode = .SelectSingleNode("EMR:Instance", NSManager)
                         If Not objNode Is Nothing Then
@@ -268,6 +270,8 @@ Public Sub New()
                             End If
                             mvareInstance.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareInstance = Nothing
                         End If
                         objNode = .SelectSingleNode("EMR:RunMode", NSManager)
                         If Not objNode Is Nothing Then
@@ -276,6 +280,8 @@ Public Sub New()
                             End If
                             mvareRunMode.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareRunMode = Nothing
                         End If
                         objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
                         If Not objNode Is Nothing Then
@@ -284,6 +290,8 @@ Public Sub New()
                             End If
                             mvareErrorStatus.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareErrorStatus = Nothing
                         End If
                         objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
                         If Not objNode Is Nothing Then
@@ -292,6 +300,8 @@ Public Sub New()
                             End If
                             mvareErrorMessage.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareErrorMessage = Nothing
                         End If
                     End With
                 objElement = Nothing
@@ -679,13 +689,15 @@ Public Sub New()
                         objNode = .SelectSingleNode("EMR:Instance", NSManager)
                         If Not objNode Is Nothing Then
                             ' An existing child is reloaded and not replaced. A part that is
-                            ' absent from the loaded node keeps its earlier object, and the
+                            ' absent from the loaded node drops its earlier object, and the
                             ' child's load result is ignored.
                             If mvareInstance Is Nothing Then
                                 mvareInstance = New xEMRInstance
                             End If
                             mvareInstance.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareInstance = Nothing
                         End If
                         objNode = .SelectSingleNode("EMR:RunMode", NSManager)
                         If Not objNode Is Nothing Then
@@ -694,6 +706,8 @@ Public Sub New()
                             End If
                             mvareRunMode.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareRunMode = Nothing
                         End If
                         objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
                         If Not objNode Is Nothing Then
@@ -702,6 +716,8 @@ Public Sub New()
                             End If
                             mvareErrorStatus.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareErrorStatus = Nothing
                         End If
                         objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
                         If Not objNode Is Nothing Then
@@ -710,6 +726,8 @@ Public Sub New()
                             End If
                             mvareErrorMessage.LoadXMLNode(objNode)
                             objNode = Nothing
+                        Else
+                            mvareErrorMessage = Nothing
                         End If
                     End With
                 objElement = Nothing

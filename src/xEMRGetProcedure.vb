@@ -67,8 +67,8 @@ Public Class xEMRGetProcedure
 
     ''' <summary>
     ''' Replaces the loaded content and returns False on any exception, without passing on the
-    ''' cause. Child objects already held are reused and are not cleared. A child whose element is
-    ''' missing from the new input keeps what it held before.
+    ''' cause. Child objects already held are reused. A child whose element is missing from the new
+    ''' input is cleared.
     ''' </summary>
     Public Function LoadXMLNode(ByRef objXMLNode As System.Xml.XmlNode) As Boolean
         Try
@@ -260,12 +260,15 @@ Public Class xEMRGetProcedure
             ' each name is loaded, and duplicates are ignored.
             objNode = .SelectSingleNode("EMR:Procedure", NSManager)
             If Not (objNode Is Nothing) Then
-                ' An existing child object is reused and loads on top of its previous state.
+                ' An existing child object is reused and loads on top of its previous state; one
+                ' missing from the new XML is dropped.
                 If mvareProcedure Is Nothing Then
                     mvareProcedure = New xEMRProcedure
                 End If
                 mvareProcedure.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareProcedure = Nothing
             End If
             objNode = .SelectSingleNode("EMR:CPT", NSManager)
             If Not (objNode Is Nothing) Then
@@ -274,6 +277,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareCPT.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareCPT = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Notes", NSManager)
             If Not (objNode Is Nothing) Then
@@ -282,6 +287,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareNotes.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareNotes = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Instance", NSManager)
             If Not (objNode Is Nothing) Then
@@ -290,6 +297,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objNode = .SelectSingleNode("EMR:CreatedDate", NSManager)
             If Not (objNode Is Nothing) Then
@@ -298,6 +307,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareCreatedDate.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareCreatedDate = Nothing
             End If
             objNode = .SelectSingleNode("EMR:CreatedBy", NSManager)
             If Not (objNode Is Nothing) Then
@@ -306,6 +317,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareCreatedBy.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareCreatedBy = Nothing
             End If
             objNode = .SelectSingleNode("EMR:UpdatedDate", NSManager)
             If Not (objNode Is Nothing) Then
@@ -314,6 +327,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareUpdatedDate.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareUpdatedDate = Nothing
             End If
             objNode = .SelectSingleNode("EMR:UpdatedBy", NSManager)
             If Not (objNode Is Nothing) Then
@@ -322,6 +337,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareUpdatedBy.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareUpdatedBy = Nothing
             End If
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not (objNode Is Nothing) Then
@@ -330,6 +347,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not (objNode Is Nothing) Then
@@ -338,6 +357,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not (objNode Is Nothing) Then
@@ -346,6 +367,8 @@ Public Class xEMRGetProcedure
                 End If
                 mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         nodes = Nothing

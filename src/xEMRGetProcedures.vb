@@ -236,8 +236,8 @@ Public Class xEMRGetProcedures
 
     ''' <summary>
     ''' Reads child elements from the loaded root into the child objects. Existing child objects are
-    ''' reused and reloaded. An element absent from the XML leaves its object as it was, so content
-    ''' from an earlier load or edit remains.
+    ''' reused and reloaded. An element absent from the XML drops its object, so no content from an
+    ''' earlier load or edit remains.
     ''' </summary>
     Private Sub LoadNodes()
 
@@ -261,6 +261,8 @@ Public Class xEMRGetProcedures
             ' this load fail.
             mvareProcedures.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareProcedures = Nothing
         End If
         xmlNode = xmlParentEl.SelectSingleNode("EMR:ProceduresNamespace", NSManager)
         If (Not xmlNode Is Nothing) Then
@@ -269,6 +271,8 @@ Public Class xEMRGetProcedures
             End If
             mvareProceduresNamespace.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareProceduresNamespace = Nothing
         End If
         xmlNode = xmlParentEl.SelectSingleNode("EMR:Instance", NSManager)
         If (Not xmlNode Is Nothing) Then
@@ -277,6 +281,8 @@ Public Class xEMRGetProcedures
             End If
             mvareInstance.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
         xmlNode = xmlParentEl.SelectSingleNode("EMR:RunMode", NSManager)
         If (Not xmlNode Is Nothing) Then
@@ -285,6 +291,8 @@ Public Class xEMRGetProcedures
             End If
             mvareRunMode.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
         xmlNode = xmlParentEl.SelectSingleNode("EMR:ErrorStatus", NSManager)
         If (Not xmlNode Is Nothing) Then
@@ -293,6 +301,8 @@ Public Class xEMRGetProcedures
             End If
             mvareErrorStatus.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
         xmlNode = xmlParentEl.SelectSingleNode("EMR:ErrorMessage", NSManager)
         If (Not xmlNode Is Nothing) Then
@@ -301,6 +311,8 @@ Public Class xEMRGetProcedures
             End If
             mvareErrorMessage.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
         xmlNode = xmlParentEl.SelectSingleNode("EMR:Query", NSManager)
         If (Not xmlNode Is Nothing) Then
@@ -309,6 +321,8 @@ Public Class xEMRGetProcedures
             End If
             mvareQuery.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareQuery = Nothing
         End If
 
 

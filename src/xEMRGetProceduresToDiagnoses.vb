@@ -210,46 +210,60 @@ Public Class xEMRGetProceduresToDiagnoses
       objNode = .SelectSingleNode("EMR:ProceduresToDiagnoses",NSManager)
       If Not objNode Is Nothing Then
         ' An existing child object is reused and reloaded. A section absent from the loaded XML
-        ' leaves any earlier object for it untouched.
+        ' drops any earlier object for it.
         If mvareProceduresToDiagnoses Is Nothing Then mvareProceduresToDiagnoses = New xEMRProceduresToDiagnoses
         mvareProceduresToDiagnoses.LoadXMLNode(objNode)
         objNode = Nothing
+      Else
+        mvareProceduresToDiagnoses = Nothing
       End If
       objNode = .SelectSingleNode("EMR:ProceduresToDiagnosesNamespace",NSManager)
       If Not objNode Is Nothing Then
         If mvareProceduresToDiagnosesNamespace Is Nothing Then mvareProceduresToDiagnosesNamespace = New xEMRProceduresToDiagnosesNamespace
         mvareProceduresToDiagnosesNamespace.LoadXMLNode(objNode)
         objNode = Nothing
+      Else
+        mvareProceduresToDiagnosesNamespace = Nothing
       End If
       objNode = .SelectSingleNode("EMR:Instance",NSManager)
       If Not objNode Is Nothing Then
         If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
         mvareInstance.LoadXMLNode(objNode)
         objNode = Nothing
+      Else
+        mvareInstance = Nothing
       End If
       objNode = .SelectSingleNode("EMR:RunMode",NSManager)
       If Not objNode Is Nothing Then
         If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
         mvareRunMode.LoadXMLNode(objNode)
         objNode = Nothing
+      Else
+        mvareRunMode = Nothing
       End If
       objNode = .SelectSingleNode("EMR:ErrorStatus",NSManager)
       If Not objNode Is Nothing Then
         If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
         mvareErrorStatus.LoadXMLNode(objNode)
         objNode = Nothing
+      Else
+        mvareErrorStatus = Nothing
       End If
       objNode = .SelectSingleNode("EMR:ErrorMessage",NSManager)
       If Not objNode Is Nothing Then
         If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
         mvareErrorMessage.LoadXMLNode(objNode)
         objNode = Nothing
+      Else
+        mvareErrorMessage = Nothing
       End If
       objNode = .SelectSingleNode("EMR:Query",NSManager)
       If Not objNode Is Nothing Then
         If mvareQuery Is Nothing Then mvareQuery = New xEMRQuery
         mvareQuery.LoadXMLNode(objNode)
         objNode = Nothing
+      Else
+        mvareQuery = Nothing
       End If
     End With
     nodeChildren = Nothing

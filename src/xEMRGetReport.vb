@@ -83,8 +83,8 @@ Public Class xEMRGetReport
                     ' the caller's node.
                     .AppendChild(.ImportNode(objXMLNode, True))
                 End If
-                ' Child fields are only ever assigned, never cleared, while loading. A child that
-                ' is missing from the new XML keeps whatever object it held before this call.
+                ' A child that is missing from the new XML drops whatever object it held before
+                ' this call.
                 LoadNodes()
             End With
             LoadXMLNode = True
@@ -270,6 +270,8 @@ Public Class xEMRGetReport
             'load values
             mvareReport.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareReport = Nothing
         End If
         ' ReportNamespace - 1:1
         xmlNode = xmlSelf.SelectSingleNode("EMR:ReportNamespace", NSManager)
@@ -280,6 +282,8 @@ Public Class xEMRGetReport
             'load values
             mvareReportNamespace.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareReportNamespace = Nothing
         End If
         ' Instance - 1:1
         xmlNode = xmlSelf.SelectSingleNode("EMR:Instance", NSManager)
@@ -290,6 +294,8 @@ Public Class xEMRGetReport
             'load values
             mvareInstance.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
         ' RunMode - 1:1
         xmlNode = xmlSelf.SelectSingleNode("EMR:RunMode", NSManager)
@@ -300,6 +306,8 @@ Public Class xEMRGetReport
             'load values
             mvareRunMode.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
         ' ErrorStatus - 1:1
         xmlNode = xmlSelf.SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -310,6 +318,8 @@ Public Class xEMRGetReport
             'load values
             mvareErrorStatus.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
         ' ErrorMessage - 1:1
         xmlNode = xmlSelf.SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -320,6 +330,8 @@ Public Class xEMRGetReport
             'load values
             mvareErrorMessage.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
         ' Query - 1:1
         xmlNode = xmlSelf.SelectSingleNode("EMR:Query", NSManager)
@@ -330,6 +342,8 @@ Public Class xEMRGetReport
             'load values
             mvareQuery.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareQuery = Nothing
         End If
         '''''''''''''''''''''''''''''''''''''
         'release ref

@@ -298,8 +298,8 @@ Public Class xEMRGetTemplate
     End Sub
     ''' <summary>
     ''' A child found in the loaded XML is loaded into the existing child object if one is held. A
-    ''' child absent from the XML keeps whatever object was held before, so earlier values survive a
-    ''' reload. Only the first matching element of each name is read.
+    ''' child absent from the XML drops whatever object was held before, so earlier values do not
+    ''' survive a reload. Only the first matching element of each name is read.
     ''' </summary>
     Private Sub LoadNodes()
         Dim objnodes As XmlNodeList
@@ -320,6 +320,8 @@ Public Class xEMRGetTemplate
 
             mvareName.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareName = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:Procedure", NSManager)
@@ -330,6 +332,8 @@ Public Class xEMRGetTemplate
 
             mvareProcedure.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareProcedure = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:Template", NSManager)
@@ -340,6 +344,8 @@ Public Class xEMRGetTemplate
 
             mvareTemplate.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareTemplate = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:Instance", NSManager)
@@ -350,6 +356,8 @@ Public Class xEMRGetTemplate
 
             mvareInstance.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareInstance = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:CreatedDate", NSManager)
@@ -360,6 +368,8 @@ Public Class xEMRGetTemplate
 
             mvareCreatedDate.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareCreatedDate = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:CreatedBy", NSManager)
@@ -370,6 +380,8 @@ Public Class xEMRGetTemplate
 
             mvareCreatedBy.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareCreatedBy = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:UpdatedDate", NSManager)
@@ -380,6 +392,8 @@ Public Class xEMRGetTemplate
 
             mvareUpdatedDate.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareUpdatedDate = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:UpdatedBy", NSManager)
@@ -390,6 +404,8 @@ Public Class xEMRGetTemplate
 
             mvareUpdatedBy.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareUpdatedBy = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:RunMode", NSManager)
@@ -400,6 +416,8 @@ Public Class xEMRGetTemplate
 
             mvareRunMode.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareRunMode = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -410,6 +428,8 @@ Public Class xEMRGetTemplate
 
             mvareErrorStatus.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareErrorStatus = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -420,6 +440,8 @@ Public Class xEMRGetTemplate
 
             mvareErrorMessage.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareErrorMessage = Nothing
         End If
         '-----------------------------------
         objnode = objcode.SelectSingleNode("EMR:Query", NSManager)
@@ -430,6 +452,8 @@ Public Class xEMRGetTemplate
 
             mvareQuery.LoadXMLNode(objnode)
             objnode = Nothing
+        Else
+            mvareQuery = Nothing
         End If
         '-----------------------------------
         objcode = Nothing

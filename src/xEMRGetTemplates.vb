@@ -212,47 +212,61 @@ mvarXMLElement = mvarXMLDOM.DocumentElement
 With mvarXMLElement
 oNode = .SelectSingleNode("EMR:Templates", NSManager)
 If Not (oNode Is Nothing) Then
-' An existing part object is reused, not replaced. A part missing from the loaded XML keeps its
-' earlier object, so GenerateXML still writes it.
+' An existing part object is reused, not replaced. A part missing from the loaded XML drops its
+' earlier object, so GenerateXML does not write it.
 If mvareTemplates Is Nothing Then mvareTemplates = New xEMRTemplates
 mvareTemplates.LoadXMLNode(oNode)
 oNode = Nothing
+Else
+mvareTemplates = Nothing
 End If
 oNode = .SelectSingleNode("EMR:TemplatesNamespace", NSManager)
 If Not (oNode Is Nothing) Then
 If mvareTemplatesNamespace Is Nothing Then mvareTemplatesNamespace = New xEMRTemplatesNamespace
 mvareTemplatesNamespace.LoadXMLNode(oNode)
 oNode = Nothing
+Else
+mvareTemplatesNamespace = Nothing
 End If
 oNode = .SelectSingleNode("EMR:Instance", NSManager)
 If Not (oNode Is Nothing) Then
 If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
 mvareInstance.LoadXMLNode(oNode)
 oNode = Nothing
+Else
+mvareInstance = Nothing
 End If
 oNode = .SelectSingleNode("EMR:RunMode", NSManager)
 If Not (oNode Is Nothing) Then
 If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
 mvareRunMode.LoadXMLNode(oNode)
 oNode = Nothing
+Else
+mvareRunMode = Nothing
 End If
 oNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
 If Not (oNode Is Nothing) Then
 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
 mvareErrorStatus.LoadXMLNode(oNode)
 oNode = Nothing
+Else
+mvareErrorStatus = Nothing
 End If
 oNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
 If Not (oNode Is Nothing) Then
 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
 mvareErrorMessage.LoadXMLNode(oNode)
 oNode = Nothing
+Else
+mvareErrorMessage = Nothing
 End If
 oNode = .SelectSingleNode("EMR:Query", NSManager)
 If Not (oNode Is Nothing) Then
 If mvareQuery Is Nothing Then mvareQuery = New xEMRQuery
 mvareQuery.LoadXMLNode(oNode)
 oNode = Nothing
+Else
+mvareQuery = Nothing
 End If
 End With
     oNodeList = Nothing

@@ -398,8 +398,8 @@ Public Class xEMRGetUser
 		With mvarXMLElement
 			' SelectSingleNode returns the first match, so only the first of several FirstName
 			' children is loaded. The path is relative and matches direct children only. If a
-			' name is missing from the node, its field keeps its earlier object, so children
-			' from a previous load or set survive a load that lacks them.
+			' name is missing from the node, its field drops its earlier object, so children
+			' from a previous load or set do not survive a load that lacks them.
 			objNode = .SelectSingleNode("EMR:FirstName", NSManager)
 			If Not objNode Is Nothing Then
 				' An existing child object is reused rather than replaced, so references
@@ -407,6 +407,8 @@ Public Class xEMRGetUser
 				If mvareFirstName Is Nothing Then mvareFirstName = New xEMRFirstName
 				mvareFirstName.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareFirstName = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:LastName", NSManager)
@@ -414,6 +416,8 @@ Public Class xEMRGetUser
 				If mvareLastName Is Nothing Then mvareLastName = New xEMRLastName
 				mvareLastName.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareLastName = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Instance", NSManager)
@@ -421,6 +425,8 @@ Public Class xEMRGetUser
 				If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
 				mvareInstance.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:MiddleName", NSManager)
@@ -428,6 +434,8 @@ Public Class xEMRGetUser
 				If mvareMiddleName Is Nothing Then mvareMiddleName = New xEMRMiddleName
 				mvareMiddleName.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareMiddleName = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Salutation", NSManager)
@@ -435,6 +443,8 @@ Public Class xEMRGetUser
 				If mvareSalutation Is Nothing Then mvareSalutation = New xEMRSalutation
 				mvareSalutation.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareSalutation = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Suffix", NSManager)
@@ -442,6 +452,8 @@ Public Class xEMRGetUser
 				If mvareSuffix Is Nothing Then mvareSuffix = New xEMRSuffix
 				mvareSuffix.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareSuffix = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Designation", NSManager)
@@ -449,6 +461,8 @@ Public Class xEMRGetUser
 				If mvareDesignation Is Nothing Then mvareDesignation = New xEMRDesignation
 				mvareDesignation.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareDesignation = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:UserGroups", NSManager)
@@ -456,6 +470,8 @@ Public Class xEMRGetUser
 				If mvareUserGroups Is Nothing Then mvareUserGroups = New xEMRUserGroups
 				mvareUserGroups.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareUserGroups = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:LoginName", NSManager)
@@ -463,6 +479,8 @@ Public Class xEMRGetUser
 				If mvareLoginName Is Nothing Then mvareLoginName = New xEMRLoginName
 				mvareLoginName.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareLoginName = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:DisplayName", NSManager)
@@ -470,6 +488,8 @@ Public Class xEMRGetUser
 				If mvareDisplayName Is Nothing Then mvareDisplayName = New xEMRDisplayName
 				mvareDisplayName.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareDisplayName = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Identifier", NSManager)
@@ -477,6 +497,8 @@ Public Class xEMRGetUser
 				If mvareIdentifier Is Nothing Then mvareIdentifier = New xEMRIdentifier
 				mvareIdentifier.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareIdentifier = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:MRA", NSManager)
@@ -484,6 +506,8 @@ Public Class xEMRGetUser
 				If mvareMRA Is Nothing Then mvareMRA = New xEMRMRA
 				mvareMRA.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareMRA = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Password", NSManager)
@@ -491,6 +515,8 @@ Public Class xEMRGetUser
 				If mvarePassword Is Nothing Then mvarePassword = New xEMRPassword
 				mvarePassword.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvarePassword = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Global", NSManager)
@@ -498,6 +524,8 @@ Public Class xEMRGetUser
 				If mvareGlobal Is Nothing Then mvareGlobal = New xEMRGlobal
 				mvareGlobal.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareGlobal = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:Active", NSManager)
@@ -505,6 +533,8 @@ Public Class xEMRGetUser
 				If mvareActive Is Nothing Then mvareActive = New xEMRActive
 				mvareActive.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareActive = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:CreatedDateTime", NSManager)
@@ -512,6 +542,8 @@ Public Class xEMRGetUser
 				If mvareCreatedDateTime Is Nothing Then mvareCreatedDateTime = New xEMRCreatedDateTime
 				mvareCreatedDateTime.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareCreatedDateTime = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:CreatedBy", NSManager)
@@ -519,6 +551,8 @@ Public Class xEMRGetUser
 				If mvareCreatedBy Is Nothing Then mvareCreatedBy = New xEMRCreatedBy
 				mvareCreatedBy.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareCreatedBy = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:UpdatedDateTime", NSManager)
@@ -526,6 +560,8 @@ Public Class xEMRGetUser
 				If mvareUpdatedDateTime Is Nothing Then mvareUpdatedDateTime = New xEMRUpdatedDateTime
 				mvareUpdatedDateTime.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareUpdatedDateTime = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:UpdatedBy", NSManager)
@@ -533,6 +569,8 @@ Public Class xEMRGetUser
 				If mvareUpdatedBy Is Nothing Then mvareUpdatedBy = New xEMRUpdatedBy
 				mvareUpdatedBy.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareUpdatedBy = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -540,6 +578,8 @@ Public Class xEMRGetUser
 				If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
 				mvareRunMode.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -547,6 +587,8 @@ Public Class xEMRGetUser
 				If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
 				mvareErrorStatus.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 
 			objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -554,6 +596,8 @@ Public Class xEMRGetUser
 				If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
 				mvareErrorMessage.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 
 		End With

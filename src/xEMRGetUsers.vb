@@ -103,8 +103,8 @@ Public Class xEMRGetUsers
                     ' cannot be appended directly.
                     .AppendChild(.ImportNode(objXMLNode, True))
                 End If
-                ' Child objects whose elements are absent from the loaded XML are left as they
-                ' were, so they still appear in the next generated output.
+                ' Child objects whose elements are absent from the loaded XML are dropped, so they
+                ' do not appear in the next generated output.
                 LoadNodes()
             End With
         Catch ex As Exception
@@ -256,6 +256,8 @@ Public Class xEMRGetUsers
                 End If
                 mvareUsers.LoadXMLNode(targetNode)
                 targetNode = Nothing
+            Else
+                mvareUsers = Nothing
             End If
 
             targetNode = .SelectSingleNode("" & "EMR:UsersNamespace", NSManager)
@@ -265,6 +267,8 @@ Public Class xEMRGetUsers
                 End If
                 mvareUsersNamespace.LoadXMLNode(targetNode)
                 targetNode = Nothing
+            Else
+                mvareUsersNamespace = Nothing
             End If
 
             targetNode = .SelectSingleNode("" & "EMR:Instance", NSManager)
@@ -274,6 +278,8 @@ Public Class xEMRGetUsers
                 End If
                 mvareInstance.LoadXMLNode(targetNode)
                 targetNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
 
             targetNode = .SelectSingleNode("" & "EMR:RunMode", NSManager)
@@ -283,6 +289,8 @@ Public Class xEMRGetUsers
                 End If
                 mvareRunMode.LoadXMLNode(targetNode)
                 targetNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
 
             targetNode = .SelectSingleNode("" & "EMR:ErrorStatus", NSManager)
@@ -292,6 +300,8 @@ Public Class xEMRGetUsers
                 End If
                 mvareErrorStatus.LoadXMLNode(targetNode)
                 targetNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
 
             targetNode = .SelectSingleNode("" & "EMR:ErrorMessage", NSManager)
@@ -301,6 +311,8 @@ Public Class xEMRGetUsers
                 End If
                 mvareErrorMessage.LoadXMLNode(targetNode)
                 targetNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
 
             targetNode = .SelectSingleNode("" & "EMR:Query", NSManager)
@@ -310,6 +322,8 @@ Public Class xEMRGetUsers
                 End If
                 mvareQuery.LoadXMLNode(targetNode)
                 targetNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
 
         End With

@@ -260,8 +260,7 @@ Public Class xEMRGetUsersRoles
 
     ''' <summary>
     ''' Loads each part from the matching EMR child of the document element. A part already present
-    ''' is reused and reloaded. A part whose element is missing keeps its previous value rather than
-    ''' being cleared.
+    ''' is reused and reloaded. A part whose element is missing is cleared.
     ''' </summary>
     Private Sub LoadNodes()
 
@@ -281,6 +280,8 @@ Public Class xEMRGetUsersRoles
                 End If
                 Call mvareUsersRoles.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareUsersRoles = Nothing
             End If
 
             objNode = .SelectSingleNode("EMR:UsersRolesNamespace", NSManager)
@@ -290,6 +291,8 @@ Public Class xEMRGetUsersRoles
                 End If
                 Call mvareUsersRolesNamespace.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareUsersRolesNamespace = Nothing
             End If
 
             objNode = .SelectSingleNode("EMR:Instance", NSManager)
@@ -299,6 +302,8 @@ Public Class xEMRGetUsersRoles
                 End If
                 Call mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
 
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -308,6 +313,8 @@ Public Class xEMRGetUsersRoles
                 End If
                 Call mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
 
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -317,6 +324,8 @@ Public Class xEMRGetUsersRoles
                 End If
                 Call mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
 
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -326,6 +335,8 @@ Public Class xEMRGetUsersRoles
                 End If
                 Call mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
 
             objNode = .SelectSingleNode("EMR:Query", NSManager)
@@ -335,6 +346,8 @@ Public Class xEMRGetUsersRoles
                 End If
                 Call mvareQuery.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
 
         End With

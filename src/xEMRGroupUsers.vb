@@ -139,9 +139,10 @@ Public Class xEMRGroupUsers
         ' Selection depends on the shared namespace manager resolving the EMR prefix, and only
         ' direct User children are taken.
         objNodeList = objRootNode.SelectNodes("EMR:User", modxResponseEMR0011VBn40.NSManager)
+        mvareUserCol = Nothing
         For Each objNode In objNodeList
-            ' The collection is created only when a User is found and is never cleared here, so
-            ' loading again adds to the users already held.
+            ' The collection is created only when a User is found; the users of an earlier load
+            ' are cleared first.
             If mvareUserCol Is Nothing Then
                 mvareUserCol = New xEMRUserCol
             End If

@@ -182,9 +182,11 @@ Public Class xEMRQuery
                 mvareRequest = New xQueryRequest()
             End If
             ' The child's result is ignored, so a failing Request or Response load does not fail
-            ' this one. Objects for elements not present keep their earlier content.
+            ' this one. Objects for elements not present are dropped.
             mvareRequest.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareRequest = Nothing
         End If
         xmlNode = xmlParentEl.SelectSingleNode("Query:Response", NSManager)
         If (Not xmlNode Is Nothing) Then
@@ -193,6 +195,8 @@ Public Class xEMRQuery
             End If
             mvareResponse.LoadXMLNode(xmlNode)
             xmlNode = Nothing
+        Else
+            mvareResponse = Nothing
         End If
 
 

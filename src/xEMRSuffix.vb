@@ -518,6 +518,7 @@ Public Class xEMRUserGroups
 		Dim objXMLNodes As System.Xml.XmlNodeList
 		With mvarXMLElement
 			objXMLNodes = .SelectNodes("EMR:Group", NSManager)
+			mvareGroupCol = Nothing
 			For Each objXMLNode In objXMLNodes
 				If mvareGroupCol Is Nothing Then
 					mvareGroupCol = New xEMRGroupCol

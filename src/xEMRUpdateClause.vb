@@ -212,7 +212,7 @@ Public Class xEMRUpdateClause
 	
 	''' <summary>
 	''' Reuses child objects that already exist instead of replacing them. A child absent from the
-	''' loaded XML keeps its earlier object and is still written by GenerateXML. Only the first
+	''' loaded XML drops its earlier object and is not written by GenerateXML. Only the first
 	''' match of each child name is read.
 	''' </summary>
 	Private Sub LoadNodes()
@@ -232,6 +232,8 @@ Public Class xEMRUpdateClause
 				End If
 				Call mvareNameNew.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareNameNew = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:ProcedureNew", NSManager)
 			If Not (objNode Is Nothing) Then
@@ -240,6 +242,8 @@ Public Class xEMRUpdateClause
 				End If
 				Call mvareProcedureNew.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareProcedureNew = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:Instance", NSManager)
 			If Not (objNode Is Nothing) Then
@@ -248,6 +252,8 @@ Public Class xEMRUpdateClause
 				End If
 				Call mvareInstance.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareInstance = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:RunMode", NSManager)
 			If Not (objNode Is Nothing) Then
@@ -256,6 +262,8 @@ Public Class xEMRUpdateClause
 				End If
 				Call mvareRunMode.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareRunMode = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
 			If Not (objNode Is Nothing) Then
@@ -264,6 +272,8 @@ Public Class xEMRUpdateClause
 				End If
 				Call mvareErrorStatus.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareErrorStatus = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
 			If Not (objNode Is Nothing) Then
@@ -272,6 +282,8 @@ Public Class xEMRUpdateClause
 				End If
 				Call mvareErrorMessage.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareErrorMessage = Nothing
 			End If
 			objNode = .SelectSingleNode("EMR:Query", NSManager)
 			If Not (objNode Is Nothing) Then
@@ -280,6 +292,8 @@ Public Class xEMRUpdateClause
 				End If
 				Call mvareQuery.LoadXMLNode(objNode)
 				objNode = Nothing
+			Else
+				mvareQuery = Nothing
 			End If
 
 		End With

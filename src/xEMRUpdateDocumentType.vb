@@ -175,8 +175,8 @@ Public Class xEMRUpdateDocumentType
 
     ''' <summary>
     ''' Only the first element of each name is taken. Wrappers already present are reused and
-    ''' reloaded. A part missing from the loaded XML keeps whatever wrapper was set before, and it
-    ''' is written out again on the next xmlNode read.
+    ''' reloaded. A part missing from the loaded XML drops whatever wrapper was set before, and it
+    ''' is not written out again on the next xmlNode read.
     ''' </summary>
     Private Sub LoadNodes()
 
@@ -193,6 +193,8 @@ Public Class xEMRUpdateDocumentType
                 End If
                 Call mvareDocumentTypeNew.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareDocumentTypeNew = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:Instance", NSManager)
@@ -202,6 +204,8 @@ Public Class xEMRUpdateDocumentType
                 End If
                 Call mvareInstance.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -211,6 +215,8 @@ Public Class xEMRUpdateDocumentType
                 End If
                 Call mvareRunMode.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -220,6 +226,8 @@ Public Class xEMRUpdateDocumentType
                 End If
                 Call mvareErrorStatus.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
 
             oNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -229,6 +237,8 @@ Public Class xEMRUpdateDocumentType
                 End If
                 Call mvareErrorMessage.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         oAllNodes = Nothing

@@ -131,7 +131,7 @@ Public Class xEMRUpdateGroup
                 End If
 
                 ' Only sub-objects found in the new XML are loaded. Those set earlier and absent
-                ' now remain, and they are written again by the next GenerateXML.
+                ' now are dropped, and they are not written again by the next GenerateXML.
                 Call LoadNodes()
             End With
             LoadXMLNode = True
@@ -291,6 +291,8 @@ Public Class xEMRUpdateGroup
                 End If
                 Call mvareGroupNew.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareGroupNew = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Instance", NSManager)
             If Not objNode Is Nothing Then
@@ -299,6 +301,8 @@ Public Class xEMRUpdateGroup
                 End If
                 Call mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not objNode Is Nothing Then
@@ -307,6 +311,8 @@ Public Class xEMRUpdateGroup
                 End If
                 Call mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not objNode Is Nothing Then
@@ -315,6 +321,8 @@ Public Class xEMRUpdateGroup
                 End If
                 Call mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not objNode Is Nothing Then
@@ -323,6 +331,8 @@ Public Class xEMRUpdateGroup
                 End If
                 Call mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         objElem = Nothing

@@ -88,7 +88,7 @@ Public Class xEMRUpdatePatient
                 ' the next access starts a fresh, empty element.
                 If Not objXMLNode Is Nothing Then .AppendChild(.ImportNode(objXMLNode, True))
                 ' Part objects already held are reused, not reset. A part absent from the new
-                ' XML keeps its earlier object and is written again by the next xmlNode read.
+                ' XML drops its earlier object and is not written again by the next xmlNode read.
                 Call LoadNodes()
             End With
             LoadXMLNode = True
@@ -235,36 +235,48 @@ Public Class xEMRUpdatePatient
                 If mvarePatientNamespace Is Nothing Then mvarePatientNamespace = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRPatientNamespace
                 Call mvarePatientNamespace.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvarePatientNamespace = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Instance", NSManager)
             If Not objNode Is Nothing Then
                 If mvareInstance Is Nothing Then mvareInstance = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRInstance
                 Call mvareInstance.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             objNode = .SelectSingleNode("EMR:RunMode", NSManager)
             If Not objNode Is Nothing Then
                 If mvareRunMode Is Nothing Then mvareRunMode = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRRunMode
                 Call mvareRunMode.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
             If Not objNode Is Nothing Then
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRErrorStatus
                 Call mvareErrorStatus.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             objNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
             If Not objNode Is Nothing Then
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRErrorMessage
                 Call mvareErrorMessage.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
             objNode = .SelectSingleNode("EMR:Query", NSManager)
             If Not objNode Is Nothing Then
                 If mvareQuery Is Nothing Then mvareQuery = New solraTra.Medical_Surgery_OperativeNote_EMR_01_RR_01_ResponseResponse.xEMRQuery
                 Call mvareQuery.LoadXMLNode(objNode)
                 objNode = Nothing
+            Else
+                mvareQuery = Nothing
             End If
         End With
         objNodeList = Nothing

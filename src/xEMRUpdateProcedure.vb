@@ -201,9 +201,9 @@ Public Class xEMRUpdateProcedure
     
     ''' <summary>
     ''' Reads only the first match for each child name, and duplicates are ignored. An existing
-    ''' child object is reloaded in place rather than replaced. A child missing from the input keeps
-    ''' its current object, so an earlier ProcedureNew, for example, is written again on the next
-    ''' xmlNode read.
+    ''' child object is reloaded in place rather than replaced. A child missing from the input drops
+    ''' its current object, so an earlier ProcedureNew, for example, is not written again on the
+    ''' next xmlNode read.
     ''' </summary>
     Private Sub LoadNodes()
         Dim iXMLNode As XmlNode
@@ -223,6 +223,8 @@ Public Class xEMRUpdateProcedure
                 
                 Call mvareProcedureNew.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareProcedureNew = Nothing
             End If
             
             iXMLNode = .SelectSingleNode("EMR:Instance", NSManager)
@@ -233,6 +235,8 @@ Public Class xEMRUpdateProcedure
                 
                 Call mvareInstance.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             
             iXMLNode = .SelectSingleNode("EMR:RunMode", NSManager)
@@ -243,6 +247,8 @@ Public Class xEMRUpdateProcedure
                 
                 Call mvareRunMode.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             
             iXMLNode = .SelectSingleNode("EMR:ErrorStatus", NSManager)
@@ -253,6 +259,8 @@ Public Class xEMRUpdateProcedure
                 
                 Call mvareErrorStatus.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             
             iXMLNode = .SelectSingleNode("EMR:ErrorMessage", NSManager)
@@ -263,6 +271,8 @@ Public Class xEMRUpdateProcedure
                 
                 Call mvareErrorMessage.LoadXMLNode(iXMLNode)
                 iXMLNode = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
                 
         End With

@@ -218,13 +218,15 @@ Public Class xEMRUpdateTemplate
            objNode = oElement.SelectSingleNode("EMR:NameNew", NSManager)
 		If Not (objNode Is Nothing) Then
 			' An existing part object is reused and reloaded, not replaced. A part missing
-			' from the new XML keeps its old value and is still written by the next
+			' from the new XML drops its old value and is not written by the next
 			' GenerateXML.
 			If mvareNameNew Is Nothing Then
 				mvareNameNew = New xEMRNameNew
 			End If
 			Call mvareNameNew.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareNameNew = Nothing
 		End If
            objNode = oElement.SelectSingleNode("EMR:ProcedureNew", NSManager)
 		If Not (objNode Is Nothing) Then
@@ -233,6 +235,8 @@ Public Class xEMRUpdateTemplate
 			End If
 			Call mvareProcedureNew.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareProcedureNew = Nothing
 		End If
            objNode = oElement.SelectSingleNode("EMR:Instance", NSManager)
 		If Not (objNode Is Nothing) Then
@@ -241,6 +245,8 @@ Public Class xEMRUpdateTemplate
 			End If
 			Call mvareInstance.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareInstance = Nothing
 		End If
            objNode = oElement.SelectSingleNode("EMR:RunMode", NSManager)
 		If Not (objNode Is Nothing) Then
@@ -249,6 +255,8 @@ Public Class xEMRUpdateTemplate
 			End If
 			Call mvareRunMode.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareRunMode = Nothing
 		End If
            objNode = oElement.SelectSingleNode("EMR:ErrorStatus", NSManager)
 		If Not (objNode Is Nothing) Then
@@ -257,6 +265,8 @@ Public Class xEMRUpdateTemplate
 			End If
 			Call mvareErrorStatus.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareErrorStatus = Nothing
 		End If
            objNode = oElement.SelectSingleNode("EMR:ErrorMessage", NSManager)
 		If Not (objNode Is Nothing) Then
@@ -265,6 +275,8 @@ Public Class xEMRUpdateTemplate
 			End If
 			Call mvareErrorMessage.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareErrorMessage = Nothing
 		End If
            objNode = oElement.SelectSingleNode("EMR:Query", NSManager)
 		If Not (objNode Is Nothing) Then
@@ -273,6 +285,8 @@ Public Class xEMRUpdateTemplate
 			End If
 			Call mvareQuery.LoadXMLNode(objNode)
 			objNode = Nothing
+		Else
+			mvareQuery = Nothing
 		End If
 		oElement = Nothing
 		objNodes = Nothing

@@ -229,53 +229,69 @@ Public Class xEMRUpdateUser
             oChild = .selectSingleNode("EMR:FirstNameNew", NSManager)
             If Not (oChild Is Nothing) Then
                 ' An existing child object is reused and reloaded. A child missing from the new
-                ' XML keeps any object from an earlier load or set, and GenerateXML writes that
-                ' object out again.
+                ' XML drops any object from an earlier load or set, so GenerateXML does not write
+                ' that object out again.
                 If mvareFirstNameNew Is Nothing Then mvareFirstNameNew = New xEMRFirstNameNew
                 mvareFirstNameNew.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareFirstNameNew = Nothing
             End If
             oChild = .selectSingleNode("EMR:LastNameNew", NSManager)
             If Not (oChild Is Nothing) Then
                 If mvareLastNameNew Is Nothing Then mvareLastNameNew = New xEMRLastNameNew
                 mvareLastNameNew.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareLastNameNew = Nothing
             End If
             oChild = .selectSingleNode("EMR:Instance", NSManager)
             If Not (oChild Is Nothing) Then
                 If mvareInstance Is Nothing Then mvareInstance = New xEMRInstance
                 mvareInstance.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareInstance = Nothing
             End If
             oChild = .selectSingleNode("EMR:Global", NSManager)
             If Not (oChild Is Nothing) Then
                 If mvareGlobal Is Nothing Then mvareGlobal = New xEMRGlobal
                 mvareGlobal.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareGlobal = Nothing
             End If
             oChild = .selectSingleNode("EMR:Active", NSManager)
             If Not (oChild Is Nothing) Then
                 If mvareActive Is Nothing Then mvareActive = New xEMRActive
                 mvareActive.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareActive = Nothing
             End If
             oChild = .selectSingleNode("EMR:RunMode", NSManager)
             If Not (oChild Is Nothing) Then
                 If mvareRunMode Is Nothing Then mvareRunMode = New xEMRRunMode
                 mvareRunMode.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareRunMode = Nothing
             End If
             oChild = .selectSingleNode("EMR:ErrorStatus", NSManager)
             If Not (oChild Is Nothing) Then
                 If mvareErrorStatus Is Nothing Then mvareErrorStatus = New xEMRErrorStatus
                 mvareErrorStatus.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareErrorStatus = Nothing
             End If
             oChild = .selectSingleNode("EMR:ErrorMessage", NSManager)
             If Not (oChild Is Nothing) Then
                 If mvareErrorMessage Is Nothing Then mvareErrorMessage = New xEMRErrorMessage
                 mvareErrorMessage.LoadXMLNode(oChild)
                 oChild = Nothing
+            Else
+                mvareErrorMessage = Nothing
             End If
         End With
         oElement = Nothing

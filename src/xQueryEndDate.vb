@@ -419,10 +419,10 @@ Public Class xQuerySeeds
         With mvarXMLElement
             'get nodes for the occurring nodes
             oNodeCol = .selectNodes("Query:Seed", NSManager)
+            mvareSeedCol = Nothing
             For Each oNode In oNodeCol
-                ' The collection is created only when at least one Seed is found, and seeds
-                ' already held are kept, so loading twice into the same object adds to the
-                ' earlier seeds.
+                ' The collection is created only when at least one Seed is found; the seeds of
+                ' an earlier load are cleared first.
                 If mvareSeedCol Is Nothing Then mvareSeedCol = New xQuerySeedCol
                 mvareSeedCol.AddObjectNode(oNode)
             Next oNode
@@ -793,29 +793,37 @@ Public Class xQuerySeed
             oNode = .selectSingleNode("Seed:Exact", NSManager)
             If Not oNode Is Nothing Then
                 ' An existing child object is reused and reloaded. A kind that is absent from
-                ' the loaded XML keeps its earlier child, and GenerateXML still writes that
+                ' the loaded XML drops its earlier child, and GenerateXML does not write that
                 ' child.
                 If mvareExact Is Nothing Then mvareExact = New xSeedExact
                 mvareExact.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareExact = Nothing
             End If
             oNode = .selectSingleNode("Seed:BeginsWith", NSManager)
             If Not oNode Is Nothing Then
                 If mvareBeginsWith Is Nothing Then mvareBeginsWith = New xSeedBeginsWith
                 mvareBeginsWith.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareBeginsWith = Nothing
             End If
             oNode = .selectSingleNode("Seed:Contains", NSManager)
             If Not oNode Is Nothing Then
                 If mvareContains Is Nothing Then mvareContains = New xSeedContains
                 mvareContains.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareContains = Nothing
             End If
             oNode = .selectSingleNode("Seed:DateRange", NSManager)
             If Not oNode Is Nothing Then
                 If mvareDateRange Is Nothing Then mvareDateRange = New xSeedDateRange
                 mvareDateRange.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareDateRange = Nothing
             End If
 
         End With

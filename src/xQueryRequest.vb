@@ -273,7 +273,7 @@ Public Class xQueryRequest
 
     ''' <summary>
     ''' Child objects that already exist are reused and reloaded. A child absent from the loaded XML
-    ''' keeps its previous object and will be written again by GenerateXML.
+    ''' drops its previous object and will not be written again by GenerateXML.
     ''' </summary>
     Private Sub LoadNodes()
         Dim cNodes As System.Xml.XmlNodeList
@@ -290,6 +290,8 @@ Public Class xQueryRequest
                 If mvareType Is Nothing Then mvareType = New xQueryType
                 mvareType.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareType = Nothing
             End If
 
             oNode = .SelectSingleNode("Query:GetRecords", NSManager)
@@ -298,6 +300,8 @@ Public Class xQueryRequest
                 If mvareGetRecords Is Nothing Then mvareGetRecords = New xQueryGetRecords
                 mvareGetRecords.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareGetRecords = Nothing
             End If
 
             oNode = .SelectSingleNode("Query:Start", NSManager)
@@ -306,6 +310,8 @@ Public Class xQueryRequest
                 If mvareStart Is Nothing Then mvareStart = New xQueryStart
                 mvareStart.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareStart = Nothing
             End If
 
             oNode = .SelectSingleNode("Query:Page", NSManager)
@@ -314,6 +320,8 @@ Public Class xQueryRequest
                 If mvarePage Is Nothing Then mvarePage = New xQueryPage
                 mvarePage.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvarePage = Nothing
             End If
 
             oNode = .SelectSingleNode("Query:BeginDate", NSManager)
@@ -322,6 +330,8 @@ Public Class xQueryRequest
                 If mvareBeginDate Is Nothing Then mvareBeginDate = New xQueryBeginDate
                 mvareBeginDate.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareBeginDate = Nothing
             End If
 
             oNode = .SelectSingleNode("Query:EndDate", NSManager)
@@ -330,6 +340,8 @@ Public Class xQueryRequest
                 If mvareEndDate Is Nothing Then mvareEndDate = New xQueryEndDate
                 mvareEndDate.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareEndDate = Nothing
             End If
 
             oNode = .SelectSingleNode("Query:Seeds", NSManager)
@@ -338,6 +350,8 @@ Public Class xQueryRequest
                 If mvareSeeds Is Nothing Then mvareSeeds = New xQuerySeeds
                 mvareSeeds.LoadXMLNode(oNode)
                 oNode = Nothing
+            Else
+                mvareSeeds = Nothing
             End If
         End With
 

@@ -297,8 +297,8 @@ Public Class xQueryResponse
 
 	''' <summary>
 	''' Rebinds mvarXMLElement to the imported root and fills the child objects from it. A child
-	''' element missing from the loaded node leaves any object already held for it in place, so
-	''' that object is still written out on the next rebuild.
+	''' element missing from the loaded node drops any object already held for it, so that object
+	''' is not written out on the next rebuild.
 	''' </summary>
 	Private Sub LoadNodes()
 
@@ -318,6 +318,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareType.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareType = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:GetRecords", NSManager)
@@ -327,6 +329,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareGetRecords.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareGetRecords = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:TotalRecords", NSManager)
@@ -336,6 +340,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareTotalRecords.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareTotalRecords = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:ResultRecords", NSManager)
@@ -345,6 +351,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareResultRecords.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareResultRecords = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:Start", NSManager)
@@ -354,6 +362,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareStart.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareStart = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:Page", NSManager)
@@ -363,6 +373,8 @@ Public Class xQueryResponse
 			End If
 			Call mvarePage.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvarePage = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:BeginDate", NSManager)
@@ -372,6 +384,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareBeginDate.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareBeginDate = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:EndDate", NSManager)
@@ -381,6 +395,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareEndDate.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareEndDate = Nothing
 		End If
 
 		objChildNode = objXMLElement.SelectSingleNode("Query:Seeds", NSManager)
@@ -390,6 +406,8 @@ Public Class xQueryResponse
 			End If
 			Call mvareSeeds.LoadXMLNode(objChildNode)
 			objChildNode = Nothing
+		Else
+			mvareSeeds = Nothing
 		End If
 
 		objXMLElement = Nothing

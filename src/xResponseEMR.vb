@@ -832,8 +832,8 @@ Partial Public Class xResponseEMR
 
     ''' <summary>
     ''' Rebinds the root to the loaded document element, then loads every section found under it.
-    ''' Sections missing from the loaded XML are not cleared. A section set before the load keeps
-    ''' its object and is written out again by the next GenerateXML.
+    ''' Sections missing from the loaded XML are cleared. A section set before the load drops
+    ''' its object and is not written out again by the next GenerateXML.
     ''' </summary>
     Private Sub LoadNodes()
         ' This must come before the lookups, which search under this element. A Nothing root makes
@@ -853,6 +853,8 @@ Partial Public Class xResponseEMR
                 ' holding a reference keep the same instance.
                 If (mvareAddProcedure Is Nothing) Then mvareAddProcedure = New xEMRAddProcedure()
                 mvareAddProcedure.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddProcedure = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -860,6 +862,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateProcedure Is Nothing) Then mvareUpdateProcedure = New xEMRUpdateProcedure()
                 mvareUpdateProcedure.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateProcedure = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -867,6 +871,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteProcedure Is Nothing) Then mvareDeleteProcedure = New xEMRDeleteProcedure()
                 mvareDeleteProcedure.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteProcedure = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -874,6 +880,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetProcedure Is Nothing) Then mvareGetProcedure = New xEMRGetProcedure()
                 mvareGetProcedure.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetProcedure = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -881,6 +889,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetProcedures Is Nothing) Then mvareGetProcedures = New xEMRGetProcedures()
                 mvareGetProcedures.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetProcedures = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -888,6 +898,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddDiagnosis Is Nothing) Then mvareAddDiagnosis = New xEMRAddDiagnosis()
                 mvareAddDiagnosis.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddDiagnosis = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -895,6 +907,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateDiagnosis Is Nothing) Then mvareUpdateDiagnosis = New xEMRUpdateDiagnosis()
                 mvareUpdateDiagnosis.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateDiagnosis = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -902,6 +916,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteDiagnosis Is Nothing) Then mvareDeleteDiagnosis = New xEMRDeleteDiagnosis()
                 mvareDeleteDiagnosis.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteDiagnosis = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -909,6 +925,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetDiagnosis Is Nothing) Then mvareGetDiagnosis = New xEMRGetDiagnosis()
                 mvareGetDiagnosis.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetDiagnosis = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -916,6 +934,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetDiagnoses Is Nothing) Then mvareGetDiagnoses = New xEMRGetDiagnoses()
                 mvareGetDiagnoses.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetDiagnoses = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -923,6 +943,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddProceduresToDiagnoses Is Nothing) Then mvareAddProceduresToDiagnoses = New xEMRAddProceduresToDiagnoses()
                 mvareAddProceduresToDiagnoses.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddProceduresToDiagnoses = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -930,6 +952,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteProceduresToDiagnoses Is Nothing) Then mvareDeleteProceduresToDiagnoses = New xEMRDeleteProceduresToDiagnoses()
                 mvareDeleteProceduresToDiagnoses.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteProceduresToDiagnoses = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -937,6 +961,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetProceduresToDiagnoses Is Nothing) Then mvareGetProceduresToDiagnoses = New xEMRGetProceduresToDiagnoses()
                 mvareGetProceduresToDiagnoses.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetProceduresToDiagnoses = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -944,6 +970,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddDocumentType Is Nothing) Then mvareAddDocumentType = New xEMRAddDocumentType()
                 mvareAddDocumentType.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddDocumentType = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -951,6 +979,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateDocumentType Is Nothing) Then mvareUpdateDocumentType = New xEMRUpdateDocumentType()
                 mvareUpdateDocumentType.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateDocumentType = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -958,6 +988,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteDocumentType Is Nothing) Then mvareDeleteDocumentType = New xEMRDeleteDocumentType()
                 mvareDeleteDocumentType.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteDocumentType = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -965,6 +997,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetDocumentType Is Nothing) Then mvareGetDocumentType = New xEMRGetDocumentType()
                 mvareGetDocumentType.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetDocumentType = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -972,6 +1006,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetDocumentTypes Is Nothing) Then mvareGetDocumentTypes = New xEMRGetDocumentTypes()
                 mvareGetDocumentTypes.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetDocumentTypes = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -979,6 +1015,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddTemplate Is Nothing) Then mvareAddTemplate = New xEMRAddTemplate()
                 mvareAddTemplate.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddTemplate = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -986,6 +1024,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateTemplate Is Nothing) Then mvareUpdateTemplate = New xEMRUpdateTemplate()
                 mvareUpdateTemplate.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateTemplate = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -993,6 +1033,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteTemplate Is Nothing) Then mvareDeleteTemplate = New xEMRDeleteTemplate()
                 mvareDeleteTemplate.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteTemplate = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1000,6 +1042,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetTemplate Is Nothing) Then mvareGetTemplate = New xEMRGetTemplate()
                 mvareGetTemplate.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetTemplate = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1007,6 +1051,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetTemplates Is Nothing) Then mvareGetTemplates = New xEMRGetTemplates()
                 mvareGetTemplates.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetTemplates = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1014,6 +1060,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddClause Is Nothing) Then mvareAddClause = New xEMRAddClause()
                 mvareAddClause.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddClause = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1021,6 +1069,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateClause Is Nothing) Then mvareUpdateClause = New xEMRUpdateClause()
                 mvareUpdateClause.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateClause = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1028,6 +1078,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteClause Is Nothing) Then mvareDeleteClause = New xEMRDeleteClause()
                 mvareDeleteClause.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteClause = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1035,6 +1087,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetClause Is Nothing) Then mvareGetClause = New xEMRGetClause()
                 mvareGetClause.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetClause = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1042,6 +1096,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetClauses Is Nothing) Then mvareGetClauses = New xEMRGetClauses()
                 mvareGetClauses.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetClauses = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1049,6 +1105,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddPatient Is Nothing) Then mvareAddPatient = New xEMRAddPatient()
                 mvareAddPatient.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddPatient = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1056,6 +1114,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdatePatient Is Nothing) Then mvareUpdatePatient = New xEMRUpdatePatient()
                 mvareUpdatePatient.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdatePatient = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1063,6 +1123,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeletePatient Is Nothing) Then mvareDeletePatient = New xEMRDeletePatient()
                 mvareDeletePatient.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeletePatient = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1070,6 +1132,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetPatient Is Nothing) Then mvareGetPatient = New xEMRGetPatient()
                 mvareGetPatient.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetPatient = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1077,6 +1141,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetPatients Is Nothing) Then mvareGetPatients = New xEMRGetPatients()
                 mvareGetPatients.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetPatients = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1084,6 +1150,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddGroup Is Nothing) Then mvareAddGroup = New xEMRAddGroup()
                 mvareAddGroup.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddGroup = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1091,6 +1159,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateGroup Is Nothing) Then mvareUpdateGroup = New xEMRUpdateGroup()
                 mvareUpdateGroup.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateGroup = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1098,6 +1168,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteGroup Is Nothing) Then mvareDeleteGroup = New xEMRDeleteGroup()
                 mvareDeleteGroup.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteGroup = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1105,6 +1177,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetGroup Is Nothing) Then mvareGetGroup = New xEMRGetGroup()
                 mvareGetGroup.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetGroup = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1112,6 +1186,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetGroups Is Nothing) Then mvareGetGroups = New xEMRGetGroups()
                 mvareGetGroups.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetGroups = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1119,6 +1195,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddDocument Is Nothing) Then mvareAddDocument = New xEMRAddDocument()
                 mvareAddDocument.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddDocument = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1126,6 +1204,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateDocument Is Nothing) Then mvareUpdateDocument = New xEMRUpdateDocument()
                 mvareUpdateDocument.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateDocument = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1133,6 +1213,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteDocument Is Nothing) Then mvareDeleteDocument = New xEMRDeleteDocument()
                 mvareDeleteDocument.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteDocument = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1140,6 +1222,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetDocument Is Nothing) Then mvareGetDocument = New xEMRGetDocument()
                 mvareGetDocument.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetDocument = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1147,6 +1231,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetDocuments Is Nothing) Then mvareGetDocuments = New xEMRGetDocuments()
                 mvareGetDocuments.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetDocuments = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1154,6 +1240,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddUser Is Nothing) Then mvareAddUser = New xEMRAddUser()
                 mvareAddUser.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddUser = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1161,6 +1249,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareUpdateUser Is Nothing) Then mvareUpdateUser = New xEMRUpdateUser()
                 mvareUpdateUser.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareUpdateUser = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1168,6 +1258,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareDeleteUser Is Nothing) Then mvareDeleteUser = New xEMRDeleteUser()
                 mvareDeleteUser.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareDeleteUser = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1175,6 +1267,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetUser Is Nothing) Then mvareGetUser = New xEMRGetUser()
                 mvareGetUser.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetUser = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1182,6 +1276,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetUsers Is Nothing) Then mvareGetUsers = New xEMRGetUsers()
                 mvareGetUsers.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetUsers = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1189,6 +1285,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetUsersRoles Is Nothing) Then mvareGetUsersRoles = New xEMRGetUsersRoles()
                 mvareGetUsersRoles.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetUsersRoles = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1196,6 +1294,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetReport Is Nothing) Then mvareGetReport = New xEMRGetReport()
                 mvareGetReport.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetReport = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1203,6 +1303,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetDraftDocumentsCount Is Nothing) Then mvareGetDraftDocumentsCount = New xEMRGetDraftDocumentsCount()
                 mvareGetDraftDocumentsCount.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetDraftDocumentsCount = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1210,6 +1312,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetTranscribedDocumentsCount Is Nothing) Then mvareGetTranscribedDocumentsCount = New xEMRGetTranscribedDocumentsCount()
                 mvareGetTranscribedDocumentsCount.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetTranscribedDocumentsCount = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1217,6 +1321,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetPendingTranscribeDocumentsCount Is Nothing) Then mvareGetPendingTranscribeDocumentsCount = New xEMRGetPendingTranscribeDocumentsCount()
                 mvareGetPendingTranscribeDocumentsCount.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetPendingTranscribeDocumentsCount = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1224,6 +1330,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareAddOtherDocument Is Nothing) Then mvareAddOtherDocument = New xEMRAddOtherDocument()
                 mvareAddOtherDocument.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareAddOtherDocument = Nothing
             End If
             xmlCurrentNode = Nothing
 
@@ -1231,6 +1339,8 @@ Partial Public Class xResponseEMR
             If Not (xmlCurrentNode Is Nothing) Then
                 If (mvareGetAddressDetails Is Nothing) Then mvareGetAddressDetails = New xEMRGetAddressDetails()
                 mvareGetAddressDetails.LoadXMLNode(xmlCurrentNode)
+            Else
+                mvareGetAddressDetails = Nothing
             End If
             xmlCurrentNode = Nothing
 

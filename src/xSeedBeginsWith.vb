@@ -392,7 +392,7 @@ Public Class xSeedBeginsWith
 			If Not (objNewNode Is Nothing) Then
 				
 				' A part that exists is loaded in place. If the input has no Seed:Name child, the
-				' earlier part stays and is written out again by GenerateXML.
+				' earlier part is dropped and not written out again by GenerateXML.
 				If mvareName Is Nothing Then
 					mvareName = New xSeedName
 				End If
@@ -410,7 +410,7 @@ Public Class xSeedBeginsWith
 			objNewNode = .SelectSingleNode("Seed:Value", NSManager)
 			If Not (objNewNode Is Nothing) Then
 				
-				' Likewise for Value: reused when present, kept unchanged when the input lacks
+				' Likewise for Value: reused when present, dropped when the input lacks
 				' Seed:Value.
 				If mvareValue Is Nothing Then
 					mvareValue = New xSeedValue

@@ -166,12 +166,14 @@ Public Class xSeedContains
             xmlNodeWork = .SelectSingleNode("Seed:Name", NSManager)
             If Not xmlNodeWork Is Nothing Then
                 ' An existing sub-object is reloaded in place, not replaced. A child missing from
-                ' the loaded node leaves the previous sub-object, and its values, untouched.
+                ' the loaded node drops the previous sub-object and its values.
                 If mvareName Is Nothing Then
                     mvareName = New xSeedName
                 End If
                 mvareName.LoadXMLNode(xmlNodeWork)
                 xmlNodeWork = Nothing
+            Else
+                mvareName = Nothing
             End If
             xmlNodeWork = .SelectSingleNode("Seed:Value", NSManager)
             If Not xmlNodeWork Is Nothing Then
@@ -180,6 +182,8 @@ Public Class xSeedContains
                 End If
                 mvareValue.LoadXMLNode(xmlNodeWork)
                 xmlNodeWork = Nothing
+            Else
+                mvareValue = Nothing
             End If
         End With
         xmlNodeList = Nothing
@@ -488,6 +492,8 @@ Public Class xSeedDateRange
                 End If
                 mvareName.LoadXMLNode(xmlNodeWork)
                 xmlNodeWork = Nothing
+            Else
+                mvareName = Nothing
             End If
             xmlNodeWork = .SelectSingleNode("Seed:BeginDate", NSManager)
             If Not xmlNodeWork Is Nothing Then
@@ -496,6 +502,8 @@ Public Class xSeedDateRange
                 End If
                 mvareBeginDate.LoadXMLNode(xmlNodeWork)
                 xmlNodeWork = Nothing
+            Else
+                mvareBeginDate = Nothing
             End If
             xmlNodeWork = .SelectSingleNode("Seed:EndDate", NSManager)
             If Not xmlNodeWork Is Nothing Then
@@ -504,6 +512,8 @@ Public Class xSeedDateRange
                 End If
                 mvareEndDate.LoadXMLNode(xmlNodeWork)
                 xmlNodeWork = Nothing
+            Else
+                mvareEndDate = Nothing
             End If
         End With
         xmlNodeList = Nothing

@@ -462,8 +462,8 @@ Public Class xSeedExact
 			If Not (objNewNode Is Nothing) Then
 				
 				' An existing part is reused and loaded in place rather than replaced. A part
-				' missing from the input keeps what it held before, and GenerateXML writes it out
-				' again.
+				' missing from the input drops what it held before, and GenerateXML does not write
+				' it out again.
 				If mvareName Is Nothing Then
 					mvareName = New xSeedName
 				End If
@@ -481,8 +481,8 @@ Public Class xSeedExact
 			objNewNode = .SelectSingleNode("Seed:Value", NSManager)
 			If Not (objNewNode Is Nothing) Then
 				
-				' Same rule for the Value part: reused if present, kept unchanged when the input
-				' has no Seed:Value child.
+				' Same rule for the Value part: reused if present, dropped when the input has no
+				' Seed:Value child.
 				If mvareValue Is Nothing Then
 					mvareValue = New xSeedValue
 				End If

@@ -39,6 +39,10 @@ Public Class ResponseTests
             objSeed.eBeginsWith.eName.vString = "FirstName"
             .eSeeds.eSeedCol.AddObject(objSeed)
         End With
+        objResponse.eDeleteGroup.eErrorMessage.vString = "old"
+        objResponse.eAddClause.eQuery.eRequest.eGetRecords.vPositiveInteger = 5
+        objResponse.eUpdateUser.eFirstNameNew.vString = "old"
+        objResponse.eDeleteUser.eErrorMessage.vString = "old"
         Dim strWritten As String = objResponse.xmlNode.OuterXml
 
         Dim objLoaded As New xResponseEMR
@@ -56,6 +60,19 @@ Public Class ResponseTests
             Assert.Equal("FirstName", .eSeeds.eSeedCol(2).eBeginsWith.eName.vString)
         End With
         Assert.Equal(strWritten, objLoaded.xmlNode.OuterXml)
+
+        ' A second load into the same object keeps nothing that its element lacks.
+        Dim objNext As New xResponseEMR
+        Dim objThird As New xEMRUser
+        objThird.vString = "third"
+        objNext.eGetGroup.eGroupUsers.eUserCol.AddObject(objThird)
+        objNext.eGetPatient.eInstance.vString = "next"
+        objNext.eDeleteGroup.eInstance.vString = "next"
+        objNext.eAddClause.eInstance.vString = "next"
+        objNext.eUpdateUser.eInstance.vString = "next"
+        objNext.eDeleteUser.eInstance.vString = "next"
+        Assert.True(objLoaded.LoadXMLNode(objNext.xmlNode))
+        Assert.Equal(objNext.xmlNode.OuterXml, objLoaded.xmlNode.OuterXml)
 
         ' A section's class loads its own element as well.
         Dim objSection As New xEMRGetPatient
