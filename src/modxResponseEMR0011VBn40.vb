@@ -18,7 +18,7 @@ Module modxResponseEMR0011VBn40
     ''' this order.
     ''' </summary>
     Private Const strAnyXPaths As String = "<XPaths><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Procedures</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Diagnoses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:ProceduresToDiagnoses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:DocumentTypes</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Template</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Templates</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Content</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Clauses</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Patient</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Patients</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Groups</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Documents</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Users</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:UsersRoles</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:Report</XPath><XPath NS=""http://www.solratra.org/Schema/Medical/Surgery/OperativeNote/EMR/01/RR/01/Response/EMR/01/"">EMR:AddressDetails</XPath></XPaths>"
-    Private Const strMinimalNamespaces As String = ""
+    Private Const strMinimalNamespaces As String = "<Namespaces/>"
     ''' <summary>
     ''' Rebuilds every element from its local name and namespace URI, so prefixes disappear but each
     ''' element keeps its namespace. Attributes are copied by qualified name. Used for "Simple XML"
@@ -137,9 +137,9 @@ Module modxResponseEMR0011VBn40
     End Function
 
     ''' <summary>
-    ''' Always returns an exception object; a passing document gives one whose Message is "Success",
+    ''' Returns an exception object; a passing document gives one whose Message is "Success",
     ''' so callers compare the message rather than test for Nothing. Load and schema errors come
-    ''' back the same way instead of being thrown.
+    ''' back the same way instead of being thrown, except a schema error with RaiseError True.
     ''' </summary>
     Public Function ValidateAgainstSchema(ByRef xmlDOM As System.Xml.XmlDocument, strSchemaLocation As String, NamespaceURI As String, ByVal errSrc As String, Optional ByRef RaiseError As Boolean = False) As System.Xml.Schema.XmlSchemaException
         Try
@@ -162,7 +162,7 @@ Module modxResponseEMR0011VBn40
                 Return New System.Xml.Schema.XmlSchemaException("Success")
             End If
 
-        Catch ex As System.Exception
+        Catch ex As System.Exception When ex IsNot mvarValidateException
             Return New System.Xml.Schema.XmlSchemaException(ex.Message)
         End Try
     End Function
